@@ -1,7 +1,6 @@
 Partial Module mdlFBDatenbank
 
 
-    Public Const FBPROTECTIONKEY As String = "<ENCRYPTION-KEY>"
     Public Function FBGetProgrammParameter(ByVal Parametername As String, ByVal Datentyp As FBProgramParameterType, Optional ByVal Tablename As String = "APPPARAMETER", Optional fbcon As FirebirdSql.Data.FirebirdClient.FbConnection = Nothing) As Object
         'dreht sich um eine Variable aus der Tabelle:
         'Paramname als String Parametername übergeben

@@ -5,7 +5,6 @@ Imports PrilaVel.mdlVerschlüsselung
 
 Partial Module mdlFBDatenbank
 
-    Public Const FBPROTECTIONKEY As String = "CHANGE_ME_PROTECTION_KEY"
 
 #Region "Data definition und Data Manipulation "
 

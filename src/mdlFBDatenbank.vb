@@ -74,6 +74,22 @@ Partial Module mdlFBDatenbank
     ''' </summary>
     ''' <param name="CString">Der ConnectionString mit allen Einstellungen.</param>
     ''' <returns>Gibt ein Boolean zurück, das aussagt, ob die Datenbankverbindung erfolgreich aufgebaut bzw. verwendet werden kann.</returns>
+    ''' <summary>
+    ''' Füllt FBcsb für die programmeigene Datenbank aus den Einstellungen (app.config).
+    ''' </summary>
+    Public Sub FB_Database_Connectionstring()
+        FBserver = My.Settings.FBServer
+        FBServerType = CType([Enum].Parse(GetType(FirebirdSql.Data.FirebirdClient.FbServerType), My.Settings.FBServerTyp), FirebirdSql.Data.FirebirdClient.FbServerType)
+        FBcsb = New FirebirdSql.Data.FirebirdClient.FbConnectionStringBuilder()
+        FBcsb.DataSource = FBserver
+        FBcsb.Port = My.Settings.FBPort
+        FBcsb.Database = My.Settings.FBDatenbank
+        FBcsb.UserID = My.Settings.FBBenutzer
+        FBcsb.Password = My.Settings.FBKennwort
+        FBcsb.Charset = My.Settings.FBZeichensatz
+        FBcsb.ServerType = FBServerType
+    End Sub
+
     Public Function FBConnectToDatabase(ByVal CString As String) As Boolean
         ' Any existing connection object counts as usable, and its open state is not checked here.
         ' Only the first call creates and opens the connection.

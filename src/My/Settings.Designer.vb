@@ -42,6 +42,78 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("localhost")>  _
+        Public ReadOnly Property FBServer() As String
+            Get
+                Return CType(Me("FBServer"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("3050")>  _
+        Public ReadOnly Property FBPort() As Integer
+            Get
+                Return CType(Me("FBPort"),Integer)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("/var/lib/firebird/3.0/data/prilavel.fdb")>  _
+        Public ReadOnly Property FBDatenbank() As String
+            Get
+                Return CType(Me("FBDatenbank"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("PRILAVEL")>  _
+        Public ReadOnly Property FBBenutzer() As String
+            Get
+                Return CType(Me("FBBenutzer"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("prilavel")>  _
+        Public ReadOnly Property FBKennwort() As String
+            Get
+                Return CType(Me("FBKennwort"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("UTF8")>  _
+        Public ReadOnly Property FBZeichensatz() As String
+            Get
+                Return CType(Me("FBZeichensatz"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("Default")>  _
+        Public ReadOnly Property FBServerTyp() As String
+            Get
+                Return CType(Me("FBServerTyp"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8080/Fernwartung.exe")>  _
+        Public ReadOnly Property FernwartungURL() As String
+            Get
+                Return CType(Me("FernwartungURL"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
