@@ -3,7 +3,7 @@
 Namespace BpNT
 
     Public Interface IAutoDataSet14
-        ReadOnly Property Fields As MBSInterfaces.AutoList(Of AutoField)
+        ReadOnly Property Fields As AutoFields
         Sub First()
         Sub Edit()
         Sub Cancel()
@@ -120,9 +120,9 @@ Namespace BpNT
             Refresh(RowAt())
         End Sub
 
-        Public ReadOnly Property Fields As MBSInterfaces.AutoList(Of AutoField) Implements IAutoDataSet14.Fields
+        Public ReadOnly Property Fields As AutoFields Implements IAutoDataSet14.Fields
             Get
-                Return New MBSInterfaces.AutoList(Of AutoField)(Function(n) New AutoField(Me, n), Function() T.Fields.Select(Function(n) New AutoField(Me, n)).ToList())
+                Return New AutoFields(Function(n) New AutoField(Me, n), Function() T.Fields.Select(Function(n) New AutoField(Me, n)).ToList())
             End Get
         End Property
 
@@ -282,6 +282,16 @@ Namespace BpNT
             RangeOn = False
             First()
         End Sub
+    End Class
+
+    Public Class AutoFields
+        Inherits MBSInterfaces.AutoList(Of AutoField)
+        Friend Sub New(Getter As Func(Of String, AutoField), Lister As Func(Of IEnumerable))
+            MyBase.New(Getter, Lister)
+        End Sub
+        Public Function ItemByName(Name As String) As AutoField
+            Return Item(Name)
+        End Function
     End Class
 
     Public Class AutoIndex
