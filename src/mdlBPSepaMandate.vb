@@ -36,7 +36,7 @@ Module mdlBPSepaMandate
         Return False
       End Try
       ' Tabellindex merken
-      BPTabelleInitialisiert.Add("BPSEPAMANDATE")
+      BPTabelleInitialisiert.Add("SEPAMANDATE")
       CType(BPSepaMandate, IAutoDataSet14).First()
     End If
 
