@@ -50,9 +50,7 @@ Partial Module mdlFBDatenbank
 		myScript = FbScript.LoadFromFile(CommonAppDataFolder & "\FBSCRIPT.TXT")
 		myScript.Parse()
 		fbbe = New FbBatchExecution(CL)
-		For Each Statement As String In myScript.Results
-			fbbe.SqlStatements.Add(Statement)
-		Next
+		fbbe.AppendSqlStatements(myScript)
 		Try
 			fbbe.Execute()
 			FBCreateTriggerStringList = True

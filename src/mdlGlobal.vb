@@ -47,6 +47,27 @@ Module mdlGlobal
     Public Const FBDataAdapter_FELDZUWEISUNGEN_Einzel = 21
     Public DGVStatusDataset As New DataSet
 
+    ''' <summary>
+    ''' Prüft die Lizenzdatei des Programms (CSProgrammLizenzcheck) und übernimmt das Ergebnis in
+    ''' PELTENEXLizenz und Lizenz.
+    ''' </summary>
+    Public Function Lizenzcheck() As Boolean
+        CSProgrammName = "PRILAVEL"
+        CSProgrammLizenz.LizenzMindestDatum = CDate(MindestDatum)
+        CSProgrammLizenzcheck()
+
+        PELTENEXLizenz.KDNr = CSProgrammLizenz.KDNr
+        PELTENEXLizenz.KDName = CSProgrammLizenz.KDName
+        PELTENEXLizenz.KDOrt = CSProgrammLizenz.KDOrt
+        PELTENEXLizenz.KDPLZ = CSProgrammLizenz.KDPLZ
+        PELTENEXLizenz.ProgrammName = CSProgrammLizenz.ProgrammName
+        PELTENEXLizenz.LizenzEndeDatum = CSProgrammLizenz.LizenzEndeDatum
+        PELTENEXLizenz.IST_DEMOVERSION = CSProgrammLizenz.IST_DEMOVERSION
+        PELTENEXLizenz.Keine_Lizenzdatei_gefunden = Not IO.File.Exists(CommonAppDataFolder & "\Lizenz\" & CSProgrammName & ".CS")
+        Lizenz = CSProgrammLizenz.LizenzIstGueltig
+        Return Lizenz
+    End Function
+
 #Region "Wasserzeichen"
     Structure Wasserzeichen_Felder
         Dim Originalbild As Bitmap

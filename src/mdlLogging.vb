@@ -26,6 +26,10 @@ Module mdlLogging
             Schreiben(EventID.ToString & " " & Text)
         End Sub
 
+        Public Sub WriteEntry(ByVal Text As String, ByVal Art As EventLogEntryType, ByVal EventID As Integer)
+            If Art = EventLogEntryType.Error Then WriteErrorEntry(Text) Else WriteEntry(Text, EventID)
+        End Sub
+
         Public Sub WriteErrorEntry(ByVal Text As String)
             Schreiben("FEHLER " & Text)
         End Sub
