@@ -33,7 +33,7 @@ Module mdlAllgemein
         Return CDbl(Wert)
     End Function
 
-    Public Function DateNOTDBNull(ByVal Wert As Object, ByVal Vorgabe As Date) As Date
+    Public Function DateNOTDBNull(ByVal Wert As Object, Optional ByVal Vorgabe As Date = #1/1/1900#) As Date
         If Wert Is Nothing OrElse IsDBNull(Wert) Then Return Vorgabe
         Return CDate(Wert)
     End Function

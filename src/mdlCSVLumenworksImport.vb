@@ -555,4 +555,19 @@ Fehlerausgabe:
 
     End Function
 
+    ''' <summary>
+    ''' Schreibt die Tabelle mit dem Trennzeichen in die Datei, bei MitKopfzeile zuerst die Spaltennamen.
+    ''' Werte mit Trennzeichen, Anführungszeichen oder Zeilenumbruch stehen in Anführungszeichen.
+    ''' </summary>
+    Public Sub ExportDataSet2CSV(ByVal Quelldataset As DataSet, ByVal Tabellenname As String, ByVal Trenner As String, ByVal Dateiname As String, ByVal MitKopfzeile As Boolean)
+        Dim Tabelle As DataTable = Quelldataset.Tables(Tabellenname)
+        Dim Feld = Function(Wert As String) If(Wert.IndexOfAny((Trenner & """" & vbCrLf).ToCharArray()) >= 0, """" & Wert.Replace("""", """""") & """", Wert)
+        Using Schreiber As New IO.StreamWriter(Dateiname, False, System.Text.Encoding.Default)
+            If MitKopfzeile Then Schreiber.WriteLine(String.Join(Trenner, Tabelle.Columns.Cast(Of DataColumn).Select(Function(Spalte) Feld(Spalte.ColumnName))))
+            For Each Zeile As DataRow In Tabelle.Rows
+                Schreiber.WriteLine(String.Join(Trenner, Zeile.ItemArray.Select(Function(Wert) Feld(StringNOTDBNull(Wert, "")))))
+            Next
+        End Using
+    End Sub
+
 End Module
