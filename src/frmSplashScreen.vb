@@ -49,7 +49,7 @@ Public NotInheritable Class frmSplashScreen
         Dim programmname As String = ""                                             'Programmname, ohne Pfad, respektive ohne Standardpfad der appdata
         ' This is the last folder of the executable's directory. For example,
         ' ...\Kunde1\PrilaVel.exe gives "Kunde1", so each install folder gets its own data folder.
-        programmname = Mid(IO.Path.GetDirectoryName(Application.ExecutablePath), InStrRev(IO.Path.GetDirectoryName(Application.ExecutablePath), "\") + 1)
+        programmname = Mid(IO.Path.GetDirectoryName(Application.ExecutablePath), InStrRev(IO.Path.GetDirectoryName(Application.ExecutablePath), IO.Path.DirectorySeparatorChar) + 1)
         Dim administratorpfad As String = System.IO.Path.GetDirectoryName(Application.StartupPath)
 
         ' Under the IDE the data folder is fixed to "PrilaVel" instead of following the build folder
@@ -100,10 +100,15 @@ Public NotInheritable Class frmSplashScreen
             startinfo.FileName = CommonAppDataFolder + "\Lizenz"
 
             'wenn kein Lizenzverzeichnis da ist
+            IO.Directory.CreateDirectory(startinfo.FileName)
             If Not IO.File.Exists(startinfo.FileName + "\In diesen Ordner kopieren Sie die PRILAVEL Lizenzdatei.txt") Then My.Computer.FileSystem.WriteAllText(startinfo.FileName + "\In diesen Ordner kopieren Sie die PrilaVel Lizenzdatei.txt", String.Empty, False)
 
             startinfo.WindowStyle = ProcessWindowStyle.Normal
-            Process.Start(startinfo)
+            Try
+                Process.Start(startinfo)
+            Catch ex As Exception
+                Protokoll.WriteErrorEntry("Der Lizenzordner konnte nicht geöffnet werden: " & ex.Message)
+            End Try
             Protokoll.WriteEntry(Meldung, 999)
             result = MessageBox.Show(Meldung, "Ungültige Lizenz", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             Programm_beenden()

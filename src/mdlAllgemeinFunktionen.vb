@@ -120,7 +120,11 @@ Module mdlAllgemein
     End Sub
 
     Public Sub Protokollordneröffnen()
-        Process.Start(CommonAppDataFolder & "\Protokoll")
+        Try
+            Process.Start(CommonAppDataFolder & "\Protokoll")
+        Catch ex As Exception
+            Protokoll.WriteErrorEntry("Der Protokollordner konnte nicht geöffnet werden: " & ex.Message)
+        End Try
     End Sub
 
     Public Sub DeleteFilesAfterXDays(ByVal Ordner As String, ByVal Tage As Integer, ByVal Endung As String)
