@@ -56,6 +56,7 @@ Partial Public Class frmHauptform
         End If
         Me.Width = intHeight
 
+        Me.StartPosition = FormStartPosition.Manual
         ' Top and Left have no fallback, so a stored 0 places the window at the screen's top-left
         ' corner.
         Me.Top = FBGetProgrammParameter("frmHauptform_top", FBProgramParameterType.INTEGER, "APPPARAMETER", Nothing)

@@ -278,10 +278,8 @@ Partial Module mdlFBDatenbank
                         _Antwort = LongNotDBnull(_Antwort, 0L)
                     Case FBProgramParameterType.PASSWORD
                         _Antwort = StringNOTDBNull(_Antwort, "")
-                        ' FBSetProgrammParameter writes values unchanged. A PASSWORD value stored
-                        ' through it must already be in the form Text_Entschluesseln with
-                        ' FBPROTECTIONKEY expects here. An empty stored string is passed through
-                        ' this call too.
+                        ' FBSetProgrammParameter stores a PASSWORD value encrypted with
+                        ' FBPROTECTIONKEY. An empty stored string is passed through this call too.
                         _Antwort = Text_Entschluesseln(FBPROTECTIONKEY, CStr(_Antwort), True)
                     Case Else
 
@@ -338,6 +336,7 @@ Partial Module mdlFBDatenbank
         End Select
         SQL &= ") values (@Paraname,@Parameterwert) Matching (Paraname);"
 
+        If Datentyp = FBProgramParameterType.PASSWORD Then Parameterwert = Text_Verschluesseln(FBPROTECTIONKEY, CStr(Parameterwert))
         cmd = New FirebirdSql.Data.FirebirdClient.FbCommand(SQL, fbcon)
         cmd.Parameters.AddWithValue("@Paraname", Parametername)
         cmd.Parameters.AddWithValue("@Parameterwert", Parameterwert)

@@ -70,11 +70,6 @@ Partial Module mdlFBDatenbank
     End Function
 
     ''' <summary>
-    ''' Öffnet die Verbindung zur Fb Datenbank, wenn sie noch nicht existiert.
-    ''' </summary>
-    ''' <param name="CString">Der ConnectionString mit allen Einstellungen.</param>
-    ''' <returns>Gibt ein Boolean zurück, das aussagt, ob die Datenbankverbindung erfolgreich aufgebaut bzw. verwendet werden kann.</returns>
-    ''' <summary>
     ''' Füllt FBcsb für die programmeigene Datenbank aus den Einstellungen (app.config).
     ''' </summary>
     Public Sub FB_Database_Connectionstring()
@@ -90,6 +85,11 @@ Partial Module mdlFBDatenbank
         FBcsb.ServerType = FBServerType
     End Sub
 
+    ''' <summary>
+    ''' Öffnet die Verbindung zur Fb Datenbank, wenn sie noch nicht existiert.
+    ''' </summary>
+    ''' <param name="CString">Der ConnectionString mit allen Einstellungen.</param>
+    ''' <returns>Gibt ein Boolean zurück, das aussagt, ob die Datenbankverbindung erfolgreich aufgebaut bzw. verwendet werden kann.</returns>
     Public Function FBConnectToDatabase(ByVal CString As String) As Boolean
         ' Any existing connection object counts as usable, and its open state is not checked here.
         ' Only the first call creates and opens the connection.
