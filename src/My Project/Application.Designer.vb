@@ -11,12 +11,14 @@ Namespace My
             Me.IsSingleInstance = False
             Me.EnableVisualStyles = True
             Me.SaveMySettingsOnExit = True
-            Me.ShutDownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterAllFormsClose
+            Me.ShutDownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
         End Sub
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.PrilaVel.frmSplashScreen
+            ' frmHauptform blendet den Startbildschirm nur aus; wird es geschlossen, endet das Programm mit ihm.
+            AddHandler Me.MainForm.VisibleChanged, Sub(sender, e) If Not Global.PrilaVel.frmSplashScreen.Visible Then AddHandler Global.PrilaVel.frmHauptform.FormClosed, Sub() Global.PrilaVel.frmSplashScreen.Close()
         End Sub
     End Class
 End Namespace
