@@ -109,7 +109,7 @@ Public Class DownloadTests
 
     <Fact>
     Public Sub Fernwartung_starten_HoltSeinProgramm()
-        ' The served program is the Portal stand-in itself: started without arguments, it ends at once.
+        ' The served program is the Portal stand-in itself: started without arguments it ends at once, with an error on the console.
         Dim Programm As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/Portal/bin/Debug/net48/Portal.exe"))
         File.Copy(Programm, Path.Combine(Web, "Fernwartung.exe"))
         Using Server As New PortalServer(Web), Dialoge As New Meldungen()
