@@ -7,11 +7,11 @@ Public Class UpdatecheckTests
     Private Anzahl As Integer = 0
 
     Public Sub New()
+        Server = New PortalServer(Ordner)
         Directory.CreateDirectory(Ordner)
         File.WriteAllText(Path.Combine(Ordner, "PrilaVelChange.txt"), "Version 1003:" & vbLf & "- Neue Hersteller")
         Protokoll = New Protokolldatei(Logdatei)
         CommonAppDataFolder = Ordner
-        Server = New PortalServer(Ordner)
         ' As CheckUpdates_Toolstrip_Click, with the stand-in in place of the update server.
         Updatecheck.CheckforBeta = False
         Updatecheck.CheckforFull = True
