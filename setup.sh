@@ -4,7 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 
-pakete="mono-devel libmono-system-windows-forms4.0-cil libmono-system-management4.0-cil libmono-system-xml-linq4.0-cil libmono-i18n4.0-all xvfb firebird3.0-server firebird3.0-utils"
+pakete="mono-devel libmono-system-windows-forms4.0-cil libmono-system-management4.0-cil libmono-system-xml-linq4.0-cil libmono-i18n4.0-all xvfb xdotool firebird3.0-server firebird3.0-utils"
 fehlend=""
 for p in $pakete; do dpkg -s "$p" >/dev/null 2>&1 || fehlend="$fehlend $p"; done
 if [ -n "$fehlend" ]; then
