@@ -131,6 +131,7 @@ Partial Public Class frmHauptform
             If Not System.IO.File.Exists(DateiParameter.Quelldateiname) Then
                 Meldung = "Die Datei: " & DateiParameter.Quelldateiname & " existiert nicht."
                 Protokoll.WriteEntry(Meldung, 999)
+                If SHKDataset.Tables.Contains(Datei) Then SHKDataset.Tables.Remove(Datei)
             Else
 
                 'sämtliche Daten einlesen:
@@ -318,7 +319,11 @@ Partial Public Class frmHauptform
         ' A folder path as FileName opens that folder in the Explorer shell.
         startInfo.FileName = HSTOrdner
         startInfo.WindowStyle = ProcessWindowStyle.Normal
-        System.Diagnostics.Process.Start(startInfo)
+        Try
+            System.Diagnostics.Process.Start(startInfo)
+        Catch ex As Exception
+            Protokoll.WriteErrorEntry("Der Ordner " & HSTOrdner & " konnte nicht geöffnet werden: " & ex.Message)
+        End Try
 
 ' Every early exit ends here, so nothing is exported and the folder is not opened.
 Buttonende:

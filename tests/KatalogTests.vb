@@ -1,0 +1,175 @@
+''' <summary>
+''' Das Hauptfenster, wie der Start es öffnet (Datenbank verbunden, Fenster gezeigt), ohne geladenen Hersteller,
+''' damit Hersteller_speichern keinen Hersteller ändert.
+''' </summary>
+Friend NotInheritable Class Hauptfenster
+    Implements IDisposable
+
+    Public ReadOnly Fenster As New frmHauptform()
+
+    Public Sub New()
+        FB_Database_Connectionstring()
+        Assert.True(FBConnectToDatabase(FBcsb.ToString()))
+        Fenster.Show()
+        Application.DoEvents()
+        Fenster.Felder_Leeren_hersteller()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Fenster.Dispose()
+    End Sub
+End Class
+
+Public Class KatalogTests
+    Implements IDisposable
+
+    Private ReadOnly Ordner As String = Path.Combine(Path.GetTempPath(), "prilavel-katalog-" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly Logdatei As String = Path.Combine(Ordner, "protokoll.log")
+    Private ReadOnly Katalog As String = Path.Combine(Ordner, "ABC_CSV", "ABC_CSV")
+
+    Public Sub New()
+        Directory.CreateDirectory(Katalog)
+        Protokoll = New Protokolldatei(Logdatei)
+        CommonAppDataFolder = Path.Combine(Ordner, "daten")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Ordner, True)
+    End Sub
+
+    Private ReadOnly Export As String = Path.Combine(Ordner, "ABC_CSV", "ABC_UL_ARTIKEL.CSV")
+
+    Private Sub Schreiben(ByVal Datei As String, ByVal ParamArray Zeilen As String())
+        File.WriteAllLines(Path.Combine(Katalog, Datei & ".csv"), Zeilen)
+    End Sub
+
+    ' Wie ein Benutzer: gewählte Datei <Ordner>\ABC_CSV\ABC_CSV.zip, Kürzel ABC, Klick auf Kombinieren. Gibt den mit dem
+    ' Leser des Programms zurückgelesenen Export, ohne Export Nothing.
+    Private Function Kombinieren(Optional ByVal Waehrenddessen As Action(Of frmHauptform) = Nothing, Optional ByVal Pfad As String = Nothing) As DataTable
+        Using Haupt As New Hauptfenster(), Dialoge As New Meldungen()
+            Haupt.Fenster.txtLokal_CSV.Text = If(Pfad, Path.Combine(Ordner, "ABC_CSV", "ABC_CSV.zip"))
+            Haupt.Fenster.txtHSTKuerzel.Text = "ABC"
+            If Waehrenddessen IsNot Nothing Then Waehrenddessen(Haupt.Fenster)
+            Haupt.Fenster.cmdKombinieren.PerformClick()
+            Assert.Equal(If(Pfad Is Nothing, 0, 1), Dialoge.Anzahl)
+        End Using
+        If Not File.Exists(Export) Then Return Nothing
+        Dim Gelesen As New DataSet()
+        Assert.True(Dateieinlesen(New CSVImportDateiParams With {.Quelldateiname = Export, .Dateityp = "CSV", .TRENNER = ";"c, .HasHeader = True,
+                                  .Zieldataset = Gelesen, .ZielTabellenname = "EXPORT", .ImportVariante = CSVImportVariante.VARIANTE2}))
+        Return Gelesen.Tables("EXPORT")
+    End Function
+
+    Private Sub Artikel(ByVal Anzahl As Integer)
+        Schreiben("artikel", {"Werksartikelnummer;Kurztext"}.Concat(Enumerable.Range(1, Anzahl).Select(Function(i) "A" & i & ";Teil " & i)).ToArray())
+    End Sub
+
+    ' Both unpack buttons are hidden in the window (cmdLokal_CSV_Unzip and grpboxBild not Visible): shown here to be clicked.
+    Private Sub Entpacken(ByVal Katalogarchiv As String, ByVal Bildarchiv As String)
+        Using Haupt As New Hauptfenster(), Dialoge As New Meldungen()
+            Haupt.Fenster.cmdLokal_CSV_Unzip.Visible = True
+            Haupt.Fenster.grpboxBild.Visible = True
+            Haupt.Fenster.txtLokal_CSV.Text = Katalogarchiv
+            Haupt.Fenster.txtLOKAL_BILD.Text = Bildarchiv
+            Haupt.Fenster.cmdLokal_CSV_Unzip.PerformClick()
+            Haupt.Fenster.cmdLokal_BILD_Unzip.PerformClick()
+            Assert.Equal(2, Dialoge.Anzahl)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Entpacken_InOrdnerNebenDemArchiv()
+        Dim Archive = {Path.Combine(Ordner, "ABC_CSV.zip"), Path.Combine(Ordner, "ABC_BILD.zip")}
+        For Each Archiv In Archive
+            Using Zip As New Ionic.Zip.ZipFile()
+                Zip.AddEntry("unter/" & Path.GetFileNameWithoutExtension(Archiv) & ".txt", "Inhalt")
+                Zip.Save(Archiv)
+            End Using
+        Next
+        Entpacken(Archive(0), Archive(1))
+        Assert.Equal("Inhalt", File.ReadAllText(Path.Combine(Ordner, "ABC_CSV", "unter", "ABC_CSV.txt")))
+        Assert.Equal("Inhalt", File.ReadAllText(Path.Combine(Ordner, "ABC_BILD", "unter", "ABC_BILD.txt")))
+        Assert.Equal("Alle Daten wurden entpackt.", Meldung)
+    End Sub
+
+    <Fact>
+    Public Sub Entpacken_FehlendesArchiv_WirdGemeldet()
+        Meldung = ""
+        Entpacken(Path.Combine(Ordner, "FEHLT.zip"), Path.Combine(Ordner, "FEHLT.zip"))
+        Assert.Equal("", Meldung)
+        Assert.False(Directory.Exists(Path.Combine(Ordner, "FEHLT")))
+    End Sub
+
+    <Fact>
+    Public Sub Kombinieren_FuehrtKatalogZusammen()
+        ' Read without a quote character, the quoted value holds a separator: A9 has one field too many and is skipped.
+        Schreiben("artikel", "Werksartikelnummer;Kurztext;WARENGRUPPEN_ID;PRODUKTGRUPPEN_ID;RABATTGRUPPEN_ID;BONUSGRUPPEN_ID;LANGTEXTNUMMER",
+                  "A1;Rohr 1/2"";W1;P1;R1;B1;L1",
+                  "A9;""Muffe; verzinkt"";;;;;",
+                  "A2;Bogen;W1;;;;")
+        Schreiben("artikelmasse", "Werksartikelnummer;Massangabe;Masswert;Masseinheit", "A1;Laenge;100;mm", "A1;DN;15;")
+        Schreiben("gruppen", "GRUPPENART;GRUPPENNUMMER;GRUPPENBEZEICHNUNG", "WG;W1;Rohre", "PG;P1;Stahl", "RG;R1;Rabatt A", "BG;B1;Bonus 1")
+        Schreiben("langtexte", "Langtextnummer;LANGTEXTZEILENNUMMER;Langtextzeile", "L1;1;Erste Zeile", "L1;2;Zweite Zeile")
+        Schreiben("artikeldokumentenzuordnungen", "Werksartikelnummer;Dokument;Dokumententyp;Bild_Verwendung;Stellvertreterkennzeichen;Dokument_Bezeichnung;Dokument_Sortierreihenfolge",
+                  "A2;Datenblatt.pdf;PDF;;0;Datenblatt;1")
+        Dim Dokument As String = Path.Combine(Ordner, "ABC_CSV", "Dokumente; Bilder", "datenblatt.pdf")
+        Directory.CreateDirectory(Path.GetDirectoryName(Dokument))
+        File.WriteAllText(Dokument, "%PDF")
+
+        Dim Zeilen = Kombinieren().Rows.Cast(Of DataRow).ToArray()
+
+        Assert.Equal({"A1", "A2"}, Zeilen.Select(Function(z) CStr(z("Werksartikelnummer"))))
+        Assert.Equal({"Rohr 1/2""", "W1", "L1", "Laenge", "100", "mm", "DN", "15", "", "Rohre", "Stahl", "Rabatt A", "Bonus 1", "Erste Zeile", "Zweite Zeile", ""},
+                     {"Kurztext", "WARENGRUPPEN_ID", "LANGTEXTNUMMER", "MASSANGABE_Laenge", "MASSWERT_Laenge", "MASSEINHEIT_Laenge", "MASSANGABE_DN", "MASSWERT_DN", "MASSEINHEIT_DN",
+                      "WARENGRUPPEN_BEZ", "PRODUKTGRUPPEN_BEZ", "RABATTGRUPPEN_BEZ", "BONUSGRUPPEN_BEZ", "LANGTEXTZEILE_1", "LANGTEXTZEILE_2", "DOK_PDF"}.Select(Function(s) CStr(Zeilen(0)(s))))
+        Assert.Equal({"Rohre", "", "", Dokument, "0", "Datenblatt", "1"},
+                     {"WARENGRUPPEN_BEZ", "PRODUKTGRUPPEN_BEZ", "LANGTEXTZEILE_1", "DOK_PDF", "DOK_PDF_STELLVERTRETER", "DOK_PDF_BEZ", "DOK_PDF_SORTIERUNG"}.Select(Function(s) CStr(Zeilen(1)(s))))
+    End Sub
+
+    <Fact>
+    Public Sub Kombinieren_Demoversion_Behaelt50Artikel()
+        Artikel(55)
+        PELTENEXLizenz.IST_DEMOVERSION = True
+        Try
+            Assert.Equal(Enumerable.Range(1, 50).Select(Function(i) "A" & i), Kombinieren().Rows.Cast(Of DataRow).Select(Function(z) CStr(z("Werksartikelnummer"))))
+        Finally
+            PELTENEXLizenz.IST_DEMOVERSION = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Abbrechen_StopptWorkerUndFolgendeSchritte()
+        Artikel(3)
+        Schreiben("artikelmasse", "Werksartikelnummer;Massangabe;Masswert;Masseinheit", "A1;DN;15;mm")
+        Schreiben("gruppen", "GRUPPENART;GRUPPENNUMMER;GRUPPENBEZEICHNUNG", "WG;W1;Rohre")
+        Dim Status As String = ""
+        ' The first progress report of the dimensions worker comes while it runs: then the user clicks Abbrechen.
+        Assert.Null(Kombinieren(Sub(f) AddHandler f.lblPBarFortschritt.TextChanged,
+                                    Sub()
+                                        If f.lblPBarFortschritt.Text.StartsWith("Artikelmasse") AndAlso Status = "" Then f.cmdAbbruch.PerformClick() : Status = f.txtStatus.Text
+                                    End Sub))
+        Assert.StartsWith("Abbruch bei Artikelmasse geklickt.", Status)
+        Assert.False(SHKDataset.Tables("ARTIKEL").Columns.Contains("WARENGRUPPEN_BEZ"))
+    End Sub
+
+    <Fact>
+    Public Sub Kombinieren_FehlendeNebendatei_WirdNurProtokolliert()
+        Artikel(2)
+        Schreiben("gruppen", "GRUPPENART;GRUPPENNUMMER;GRUPPENBEZEICHNUNG", "WG;W1;Rohre")
+        Assert.True(Kombinieren().Columns.Contains("WARENGRUPPEN_BEZ"))
+        ' Combined again without the groups file: nothing of the earlier groups may be left.
+        File.Delete(Path.Combine(Katalog, "gruppen.csv"))
+        Dim Export = Kombinieren()
+        Assert.Equal({"Werksartikelnummer", "Kurztext"}, Export.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal(2, Export.Rows.Count)
+        Assert.Contains("gruppen.csv existiert nicht.", File.ReadAllText(Logdatei))
+    End Sub
+
+    <Fact>
+    Public Sub Kombinieren_OhneCsvPfad_MeldetUndEndet()
+        Artikel(2)
+        Assert.Null(Kombinieren(Pfad:=""))
+        Assert.Equal("Kein CSV Dateiname angegeben - so kann nichts eingelesen werden.", Meldung)
+    End Sub
+
+End Class
