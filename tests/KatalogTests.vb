@@ -1,31 +1,10 @@
-''' <summary>
-''' Das Hauptfenster, wie der Start es öffnet (Datenbank verbunden, Fenster gezeigt), ohne geladenen Hersteller,
-''' damit Hersteller_speichern keinen Hersteller ändert.
-''' </summary>
-Friend NotInheritable Class Hauptfenster
-    Implements IDisposable
-
-    Public ReadOnly Fenster As New frmHauptform()
-
-    Public Sub New()
-        FB_Database_Connectionstring()
-        Assert.True(FBConnectToDatabase(FBcsb.ToString()))
-        Fenster.Show()
-        Application.DoEvents()
-        Fenster.Felder_Leeren_hersteller()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Fenster.Dispose()
-    End Sub
-End Class
-
 Public Class KatalogTests
     Implements IDisposable
 
     Private ReadOnly Ordner As String = Path.Combine(Path.GetTempPath(), "prilavel-katalog-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly Logdatei As String = Path.Combine(Ordner, "protokoll.log")
     Private ReadOnly Katalog As String = Path.Combine(Ordner, "ABC_CSV", "ABC_CSV")
+    Private ReadOnly Export As String = Path.Combine(Ordner, "ABC_CSV", "ABC_UL_ARTIKEL.CSV")
 
     Public Sub New()
         Directory.CreateDirectory(Katalog)
@@ -33,24 +12,34 @@ Public Class KatalogTests
         CommonAppDataFolder = Path.Combine(Ordner, "daten")
     End Sub
 
+    ' Disposed, not closed: closing would store the window's layout in APPPARAMETER.
     Public Sub Dispose() Implements IDisposable.Dispose
+        If Haupt IsNot Nothing Then Haupt.Dispose()
         Directory.Delete(Ordner, True)
     End Sub
 
-    Private ReadOnly Export As String = Path.Combine(Ordner, "ABC_CSV", "ABC_UL_ARTIKEL.CSV")
+    Private Haupt As frmHauptform
+
+    ' The main window without a loaded manufacturer, so that Hersteller_speichern (called by cmdKombinieren) changes none.
+    Private Function Fenster() As frmHauptform
+        Haupt = Oeffnen()
+        Haupt.Felder_Leeren_hersteller()
+        Return Haupt
+    End Function
 
     Private Sub Schreiben(ByVal Datei As String, ByVal ParamArray Zeilen As String())
         File.WriteAllLines(Path.Combine(Katalog, Datei & ".csv"), Zeilen)
     End Sub
 
     ' Wie ein Benutzer: gewählte Datei <Ordner>\ABC_CSV\ABC_CSV.zip, Kürzel ABC, Klick auf Kombinieren. Gibt den mit dem
-    ' Leser des Programms zurückgelesenen Export, ohne Export Nothing.
+    ' Leser des Programms zurückgelesenen Export, ohne Export Nothing. Nur ein leerer Pfad gibt eine Meldung.
     Private Function Kombinieren(Optional ByVal Waehrenddessen As Action(Of frmHauptform) = Nothing, Optional ByVal Pfad As String = Nothing) As DataTable
-        Using Haupt As New Hauptfenster(), Dialoge As New Meldungen()
-            Haupt.Fenster.txtLokal_CSV.Text = If(Pfad, Path.Combine(Ordner, "ABC_CSV", "ABC_CSV.zip"))
-            Haupt.Fenster.txtHSTKuerzel.Text = "ABC"
-            If Waehrenddessen IsNot Nothing Then Waehrenddessen(Haupt.Fenster)
-            Haupt.Fenster.cmdKombinieren.PerformClick()
+        Dim F As frmHauptform = Fenster()
+        F.txtLokal_CSV.Text = If(Pfad, Path.Combine(Ordner, "ABC_CSV", "ABC_CSV.zip"))
+        F.txtHSTKuerzel.Text = "ABC"
+        If Waehrenddessen IsNot Nothing Then Waehrenddessen(F)
+        Using Dialoge As New Meldungen()
+            F.cmdKombinieren.PerformClick()
             Assert.Equal(If(Pfad Is Nothing, 0, 1), Dialoge.Anzahl)
         End Using
         If Not File.Exists(Export) Then Return Nothing
@@ -66,13 +55,14 @@ Public Class KatalogTests
 
     ' Both unpack buttons are hidden in the window (cmdLokal_CSV_Unzip and grpboxBild not Visible): shown here to be clicked.
     Private Sub Entpacken(ByVal Katalogarchiv As String, ByVal Bildarchiv As String)
-        Using Haupt As New Hauptfenster(), Dialoge As New Meldungen()
-            Haupt.Fenster.cmdLokal_CSV_Unzip.Visible = True
-            Haupt.Fenster.grpboxBild.Visible = True
-            Haupt.Fenster.txtLokal_CSV.Text = Katalogarchiv
-            Haupt.Fenster.txtLOKAL_BILD.Text = Bildarchiv
-            Haupt.Fenster.cmdLokal_CSV_Unzip.PerformClick()
-            Haupt.Fenster.cmdLokal_BILD_Unzip.PerformClick()
+        Dim F As frmHauptform = Fenster()
+        F.cmdLokal_CSV_Unzip.Visible = True
+        F.grpboxBild.Visible = True
+        F.txtLokal_CSV.Text = Katalogarchiv
+        F.txtLOKAL_BILD.Text = Bildarchiv
+        Using Dialoge As New Meldungen()
+            F.cmdLokal_CSV_Unzip.PerformClick()
+            F.cmdLokal_BILD_Unzip.PerformClick()
             Assert.Equal(2, Dialoge.Anzahl)
         End Using
     End Sub
@@ -159,9 +149,9 @@ Public Class KatalogTests
         Assert.True(Kombinieren().Columns.Contains("WARENGRUPPEN_BEZ"))
         ' Combined again without the groups file: nothing of the earlier groups may be left.
         File.Delete(Path.Combine(Katalog, "gruppen.csv"))
-        Dim Export = Kombinieren()
-        Assert.Equal({"Werksartikelnummer", "Kurztext"}, Export.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
-        Assert.Equal(2, Export.Rows.Count)
+        Dim Ohne = Kombinieren()
+        Assert.Equal({"Werksartikelnummer", "Kurztext"}, Ohne.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal(2, Ohne.Rows.Count)
         Assert.Contains("gruppen.csv existiert nicht.", File.ReadAllText(Logdatei))
     End Sub
 
