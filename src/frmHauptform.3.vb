@@ -274,8 +274,6 @@ Partial Public Class frmHauptform
         ' ColumnBound fires once per column. Layout and captions are applied only when the last
         ' column is bound, so every column exists by then.
         If e.Column.Index = (FBDataset.Tables("Hersteller").Columns.Count - 1) Then
-            ' A stored column layout is applied only when the program parameter is not empty.
-            If Not AllgeWert = "" Then LightGrid_LoadColumnLayoutOrder(DGV_Hersteller, AllgeWert)
             Spaltenanzahl = DGV_Hersteller.Columns.Count - 1
             For i = 0 To Spaltenanzahl
                 Select Case UCase(DGV_Hersteller.Columns(i).Text)
@@ -289,6 +287,9 @@ Partial Public Class frmHauptform
                         DGV_Hersteller.Columns(i).Visible = False
                 End Select
             Next
+            ' The layout is stored under the captions, so it is applied after they are set, and only
+            ' when the program parameter is not empty.
+            If Not AllgeWert = "" Then LightGrid_LoadColumnLayoutOrder(DGV_Hersteller, AllgeWert)
         End If
     End Sub
     Private Sub cmdMagicWeb_CSV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMagicWeb_CSV.Click

@@ -91,6 +91,7 @@ Public Class HauptformTests
 
         F = Oeffnen()
         Assert.Equal(New Drawing.Rectangle(37, 41, 900, 700), F.Bounds)
+        Assert.Equal(123, F.DGV_Hersteller.Columns.First(Function(c) c.Text = "Hersteller").Width)
         Assert.Equal({"kunde", "geheim"}, {F.txtSHKBenutzername.Text, F.txtSHKKennwort.Text})
         Assert.StartsWith("CS SHK Kombinierer V:", F.lblStatus_CSMProgrammversion.Text)
         Assert.StartsWith("Vollversion freigeschaltet - Lizenz bis: ", F.lblStatus_Lizenzbis.Text)
