@@ -184,4 +184,14 @@ Public Class HauptformTests
         Assert.Equal({"ABC_11_CSV_GESAMT_OP.zip", "ABC_BILDER_WEB_B.zip", "ABC_BILDZ_WEB_GESAMT.zip", "ABC_DOKUMENTE.zip", "ABC_DOKZ_GESAMT.zip"}, Vorschlaege)
     End Sub
 
+    <Fact>
+    Public Sub Hilfedatei_Fehlt_Meldung()
+        Dim F As frmHauptform = Oeffnen()
+        Using Meldung As New Meldungen()
+            F.ToolStripMenuItemHilfedateiAufrufen.PerformClick()
+            Assert.Equal(1, Meldung.Anzahl)
+        End Using
+        Assert.Contains("PrilaVel Anleitung.pdf nicht finden.", File.ReadAllText(Path.Combine(Ordner, "protokoll.txt")))
+    End Sub
+
 End Class
