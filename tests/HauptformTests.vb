@@ -91,6 +91,7 @@ Public Class HauptformTests
 
         F = Oeffnen()
         Assert.Equal(New Drawing.Rectangle(37, 41, 900, 700), F.Bounds)
+        Assert.Equal(123, F.DGV_Hersteller.Columns.First(Function(c) c.Text = "Hersteller").Width)
         Assert.Equal({"kunde", "geheim"}, {F.txtSHKBenutzername.Text, F.txtSHKKennwort.Text})
         Assert.StartsWith("CS SHK Kombinierer V:", F.lblStatus_CSMProgrammversion.Text)
         Assert.StartsWith("Vollversion freigeschaltet - Lizenz bis: ", F.lblStatus_Lizenzbis.Text)
@@ -181,6 +182,16 @@ Public Class HauptformTests
             Assert.Equal(Datei, Knoepfe(Knopf).Text)
         Next
         Assert.Equal({"ABC_11_CSV_GESAMT_OP.zip", "ABC_BILDER_WEB_B.zip", "ABC_BILDZ_WEB_GESAMT.zip", "ABC_DOKUMENTE.zip", "ABC_DOKZ_GESAMT.zip"}, Vorschlaege)
+    End Sub
+
+    <Fact>
+    Public Sub Hilfedatei_Fehlt_Meldung()
+        Dim F As frmHauptform = Oeffnen()
+        Using Meldung As New Meldungen()
+            F.ToolStripMenuItemHilfedateiAufrufen.PerformClick()
+            Assert.Equal(1, Meldung.Anzahl)
+        End Using
+        Assert.Contains("PrilaVel Anleitung.pdf nicht finden.", File.ReadAllText(Path.Combine(Ordner, "protokoll.txt")))
     End Sub
 
 End Class
