@@ -4,7 +4,6 @@
 Module mdlLogging
 
     Public Enum ProtokollEventID
-        Allgemein = 999
         BPSpezifisch = 500
     End Enum
 
