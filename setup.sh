@@ -16,7 +16,7 @@ fi
 einstellung() { sed -n "/name=\"$1\"/{n;s/.*<value>\(.*\)<\/value>.*/\1/p}" src/app.config; }
 fb_benutzer=$(einstellung FBBenutzer); fb_kennwort=$(einstellung FBKennwort); fb_datenbank=$(einstellung FBDatenbank)
 . /etc/firebird/3.0/SYSDBA.password
-if ! pgrep -x fbguard >/dev/null; then
+if ! (echo > /dev/tcp/127.0.0.1/3050) 2>/dev/null; then
   mkdir -p /var/run/firebird3.0 && chown firebird:firebird /var/run/firebird3.0
   su -s /bin/sh firebird -c "/usr/sbin/fbguard -daemon -forever"
   for i in $(seq 1 50); do (echo > /dev/tcp/127.0.0.1/3050) 2>/dev/null && break; sleep 0.2; done
