@@ -92,13 +92,8 @@ Module mdlAllgemein
     End Function
 
     ''' <summary>Alle Steuerelemente des Formulars, auch die in Containern.</summary>
-    Public Function AllControls(ByVal frm As Control) As ArrayList
-        Dim Liste As New ArrayList
-        For Each Element As Control In frm.Controls
-            Liste.Add(Element)
-            Liste.AddRange(AllControls(Element))
-        Next
-        Return Liste
+    Public Function AllControls(ByVal frm As Form) As ArrayList
+        Return PureAllControls(frm)
     End Function
 
     Public Function FormIsLoaded(ByVal Formularname As String) As Boolean
