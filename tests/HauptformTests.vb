@@ -118,10 +118,15 @@ Public Class HauptformTests
         F.chkMitPreise.Checked = True
         Klicken(F, ID)
         Assert.Equal({Praefix, "TST", "4711", "True"}, {F.txtHstName.Text, F.txtHSTKuerzel.Text, F.txtHstId.Text, F.chkMitPreise.Checked.ToString})
+        Dim Zeile = F.DGV_Hersteller.Rows.First(Function(z) z.Cells(0).Text = ID)
+        Assert.Equal({Praefix, "TST"}, {Zeile.Cells(1).Text, Zeile.Cells(2).Text})
 
         F.txtLokal_CSV.Text = "/daten/TST.zip"
         F.txtWeb_Dok_ZO.Text = "http://portal/TST_DOKZ_GESAMT.zip"
+        F.txtHstName.Text = Praefix & " Musterwerke"
+        F.txtHSTKuerzel.Text = "MUS"
         F.cmdSpeichern.PerformClick()
+        Assert.Equal({Praefix & " Musterwerke", "MUS"}, {Zeile.Cells(1).Text, Zeile.Cells(2).Text})
         Assert.Equal("/daten/TST.zip", Abfrage("select LOKAL_CSV from HERSTELLER where ID = @p0", ID))
         Assert.Equal("http://portal/TST_DOKZ_GESAMT.zip", Abfrage("select WEB_DOK_ZO from HERSTELLER where ID = @p0", ID))
 

@@ -14,7 +14,8 @@ Namespace PureComponents.EntrySet.Lists
 
   ''' <summary>
   ''' A read-only grid. With AutoBinding it shows the rows of DataSource (a DataTable), raising
-  ''' ColumnBound per column and RowBinding per row; a click on a cell raises CellClick.
+  ''' ColumnBound per column and RowBinding per row, and follows later changes of those rows;
+  ''' a click on a cell raises CellClick.
   ''' </summary>
   Public Class LightGrid
     Inherits UserControl
@@ -25,6 +26,7 @@ Namespace PureComponents.EntrySet.Lists
       .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .MultiSelect = False}
     Private _dataSource As Object
     Private _autoBinding As Boolean
+    Private _boundTable As DataTable
     Friend SelectedRow As LightGridRow
 
     Public Event ColumnBound(sender As Object, e As ColumnBoundEventArgs)
@@ -99,6 +101,11 @@ Namespace PureComponents.EntrySet.Lists
     Private Sub Bind()
       Dim table = TryCast(_dataSource, DataTable)
       If Not _autoBinding OrElse table Is Nothing Then Return
+      If _boundTable IsNot table Then
+        If _boundTable IsNot Nothing Then RemoveHandler _boundTable.RowChanged, AddressOf TableRowChanged
+        AddHandler table.RowChanged, AddressOf TableRowChanged
+        _boundTable = table
+      End If
       SelectedRow = Nothing
       Rows.Clear()
       Columns.Clear()
@@ -114,12 +121,22 @@ Namespace PureComponents.EntrySet.Lists
       For Each dr As DataRow In table.Rows
         If dr.RowState = DataRowState.Deleted Then Continue For
         Dim texts = dr.ItemArray.Select(Function(v) v.ToString()).ToArray()
-        Dim row As New LightGridRow(Me, View.Rows.Add(texts))
-        For Each t In texts
-          row.Cells.Add(New LightGridCell(row, t))
+        Dim row As New LightGridRow(Me, View.Rows.Add(texts), dr)
+        For i = 0 To texts.Length - 1
+          row.Cells.Add(New LightGridCell(row, i))
         Next
         Rows.Add(row)
         RaiseEvent RowBinding(Me, New RowBindingEventArgs(row))
+      Next
+    End Sub
+
+    ' A changed row of the bound table shows its new values.
+    Private Sub TableRowChanged(sender As Object, e As DataRowChangeEventArgs)
+      If e.Row.RowState = DataRowState.Deleted OrElse e.Row.RowState = DataRowState.Detached Then Return
+      Dim row = Rows.FirstOrDefault(Function(r) r.Source Is e.Row)
+      If row Is Nothing Then Return
+      For i = 0 To row.Cells.Count - 1
+        View.Rows(row.Index).Cells(i).Value = e.Row(i).ToString()
       Next
     End Sub
 
@@ -219,22 +236,29 @@ Namespace PureComponents.EntrySet.Lists
 
   Public Class LightGridRow
     Friend ReadOnly Grid As LightGrid
-    Friend Sub New(grid As LightGrid, index As Integer)
+    Friend ReadOnly Source As DataRow
+    Friend Sub New(grid As LightGrid, index As Integer, source As DataRow)
       Me.Grid = grid
       Me.Index = index
+      Me.Source = source
     End Sub
     Public ReadOnly Property Index As Integer
     Public ReadOnly Property Cells As New List(Of LightGridCell)
   End Class
 
-  ''' <summary>A cell; selecting it selects its row (one row at a time).</summary>
+  ''' <summary>A cell; its text is the one shown, and selecting it selects its row (one row at a time).</summary>
   Public Class LightGridCell
-    Friend Sub New(row As LightGridRow, text As String)
+    Private ReadOnly columnIndex As Integer
+    Friend Sub New(row As LightGridRow, columnIndex As Integer)
       Me.Row = row
-      Me.Text = text
+      Me.columnIndex = columnIndex
     End Sub
     Public ReadOnly Property Row As LightGridRow
     Public ReadOnly Property Text As String
+      Get
+        Return CStr(Row.Grid.View.Rows(Row.Index).Cells(columnIndex).Value)
+      End Get
+    End Property
     Public Property UseLocalStyle As Boolean
     Public ReadOnly Property Style As New LightGridCellStyle
     Public Property Selected As Boolean
