@@ -4,13 +4,16 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 
-pakete="mono-devel libmono-system-windows-forms4.0-cil libmono-system-management4.0-cil libmono-system-xml-linq4.0-cil libmono-i18n4.0-all xvfb xdotool firebird3.0-server firebird3.0-utils"
+pakete="locales mono-devel libmono-system-windows-forms4.0-cil libmono-system-management4.0-cil libmono-system-xml-linq4.0-cil libmono-i18n4.0-all xvfb xdotool firebird3.0-server firebird3.0-utils"
 fehlend=""
 for p in $pakete; do dpkg -s "$p" >/dev/null 2>&1 || fehlend="$fehlend $p"; done
 if [ -n "$fehlend" ]; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $fehlend >/dev/null
 fi
+
+# The locale of LANG=de_DE.UTF-8: without it, Mono reads and writes Encoding.Default as ASCII.
+locale -a | grep -qx 'de_DE.utf8' || localedef -i de_DE -f UTF-8 de_DE.UTF-8
 
 # Firebird server on localhost:3050, with the user and database that src/app.config names.
 einstellung() { sed -n "/name=\"$1\"/{n;s/.*<value>\(.*\)<\/value>.*/\1/p}" src/app.config; }

@@ -96,7 +96,7 @@ Public Class KatalogTests
         Schreiben("artikel", "Werksartikelnummer;Kurztext;WARENGRUPPEN_ID;PRODUKTGRUPPEN_ID;RABATTGRUPPEN_ID;BONUSGRUPPEN_ID;LANGTEXTNUMMER",
                   "A1;Rohr 1/2"";W1;P1;R1;B1;L1",
                   "A9;""Muffe; verzinkt"";;;;;",
-                  "A2;Bogen;W1;;;;")
+                  "A2;Spülkasten weiß;W1;;;;")
         Schreiben("artikelmasse", "Werksartikelnummer;Massangabe;Masswert;Masseinheit", "A1;Laenge;100;mm", "A1;DN;15;")
         Schreiben("gruppen", "GRUPPENART;GRUPPENNUMMER;GRUPPENBEZEICHNUNG", "WG;W1;Rohre", "PG;P1;Stahl", "RG;R1;Rabatt A", "BG;B1;Bonus 1")
         Schreiben("langtexte", "Langtextnummer;LANGTEXTZEILENNUMMER;Langtextzeile", "L1;1;Erste Zeile", "L1;2;Zweite Zeile")
@@ -112,8 +112,8 @@ Public Class KatalogTests
         Assert.Equal({"Rohr 1/2""", "W1", "L1", "Laenge", "100", "mm", "DN", "15", "", "Rohre", "Stahl", "Rabatt A", "Bonus 1", "Erste Zeile", "Zweite Zeile", ""},
                      {"Kurztext", "WARENGRUPPEN_ID", "LANGTEXTNUMMER", "MASSANGABE_Laenge", "MASSWERT_Laenge", "MASSEINHEIT_Laenge", "MASSANGABE_DN", "MASSWERT_DN", "MASSEINHEIT_DN",
                       "WARENGRUPPEN_BEZ", "PRODUKTGRUPPEN_BEZ", "RABATTGRUPPEN_BEZ", "BONUSGRUPPEN_BEZ", "LANGTEXTZEILE_1", "LANGTEXTZEILE_2", "DOK_PDF"}.Select(Function(s) CStr(Zeilen(0)(s))))
-        Assert.Equal({"Rohre", "", "", Dokument, "0", "Datenblatt", "1"},
-                     {"WARENGRUPPEN_BEZ", "PRODUKTGRUPPEN_BEZ", "LANGTEXTZEILE_1", "DOK_PDF", "DOK_PDF_STELLVERTRETER", "DOK_PDF_BEZ", "DOK_PDF_SORTIERUNG"}.Select(Function(s) CStr(Zeilen(1)(s))))
+        Assert.Equal({"Spülkasten weiß", "Rohre", "", "", Dokument, "0", "Datenblatt", "1"},
+                     {"Kurztext", "WARENGRUPPEN_BEZ", "PRODUKTGRUPPEN_BEZ", "LANGTEXTZEILE_1", "DOK_PDF", "DOK_PDF_STELLVERTRETER", "DOK_PDF_BEZ", "DOK_PDF_SORTIERUNG"}.Select(Function(s) CStr(Zeilen(1)(s))))
     End Sub
 
     <Fact>
