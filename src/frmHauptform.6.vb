@@ -239,9 +239,9 @@ Partial Public Class frmHauptform
         Updatecheck.CheckforBeta = False
         Updatecheck.CheckforFull = True
         Updatecheck.URL_PHP_BETA = ""
-        Updatecheck.URL_PHP_FULL = "https://updates.example/Dateien/V5/PrilaVel/PrilaVelVersion.php"
+        Updatecheck.URL_PHP_FULL = My.Settings.UpdateURL & "PrilaVelVersion.php"
         Updatecheck.CurrentFullVersion = 1002
-        Updatecheck.ChangeURLPath = "https://updates.example/Dateien/V5/PrilaVel/PrilaVelChange.txt"
+        Updatecheck.ChangeURLPath = My.Settings.UpdateURL & "PrilaVelChange.txt"
         Updatecheck.Silent = False
         Dim dr As Windows.Forms.DialogResult
         Dim AFrmCheckforUpdates As New FrmCheckforUpdates

@@ -12,31 +12,30 @@ Public Class UpdatecheckTests
         File.WriteAllText(Path.Combine(Ordner, "PrilaVelChange.txt"), "Version 1003:" & vbLf & "- Neue Hersteller")
         Protokoll = New Protokolldatei(Logdatei)
         CommonAppDataFolder = Ordner
-        ' As CheckUpdates_Toolstrip_Click, with the stand-in in place of the update server.
-        Updatecheck.CheckforBeta = False
-        Updatecheck.CheckforFull = True
-        Updatecheck.URL_PHP_BETA = ""
-        Updatecheck.URL_PHP_FULL = Server.Url & "PrilaVelVersion.php"
-        Updatecheck.CurrentFullVersion = 1002
-        Updatecheck.ChangeURLPath = Server.Url & "PrilaVelChange.txt"
-        Updatecheck.Silent = False
+        Global.PrilaVel.My.MySettings.Default("UpdateURL") = Server.Url
     End Sub
 
+    Private Haupt As frmHauptform
+
+    ' Disposed, not closed: closing would store the window's layout in APPPARAMETER.
     Public Sub Dispose() Implements IDisposable.Dispose
+        If Haupt IsNot Nothing Then Haupt.Dispose()
         Server.Dispose()
         Directory.Delete(Ordner, True)
     End Sub
 
-    ' Opens the form as the handler does and returns what it shows once it is up.
+    ' "? > auf Updates prüfen" in the main window; returns what the update window shows once it has asked the server.
     Private Function Zeigen() As String
         Dim Inhalt As String = ""
-        Using Fenster As New FrmCheckforUpdates, Dialoge As New Meldungen()
-            AddHandler Fenster.Shown, Sub()
-                                          Inhalt = Fenster.lblMeldung.Text & vbLf & Fenster.txtAenderungen.Text
-                                          Fenster.Close()
-                                      End Sub
-            Fenster.WindowState = FormWindowState.Normal
-            Fenster.ShowDialog()
+        Haupt = Oeffnen()
+        Using Uhr As New Windows.Forms.Timer With {.Interval = 200, .Enabled = True}, Dialoge As New Meldungen()
+            AddHandler Uhr.Tick, Sub()
+                                     For Each Fenster In Application.OpenForms.OfType(Of FrmCheckforUpdates).Where(Function(f) f.lblMeldung.Text <> "Suche nach Updates ...").ToList()
+                                         Inhalt = Fenster.lblMeldung.Text & vbLf & Fenster.txtAenderungen.Text
+                                         Fenster.Close()
+                                     Next
+                                 End Sub
+            Haupt.CheckUpdates_Toolstrip.PerformClick()
             Anzahl = Dialoge.Anzahl
         End Using
         Return Inhalt
@@ -60,7 +59,7 @@ Public Class UpdatecheckTests
 
     <Fact>
     Public Sub KeinServer_MeldetEsOhneAusnahme()
-        Updatecheck.URL_PHP_FULL = "http://127.0.0.1:" & PortalServer.FreierPort() & "/PrilaVelVersion.php"
+        Global.PrilaVel.My.MySettings.Default("UpdateURL") = "http://127.0.0.1:" & PortalServer.FreierPort() & "/"
         Zeigen()
         Assert.Equal(1, Anzahl)
         Assert.Contains("nicht erreichbar", Meldung)

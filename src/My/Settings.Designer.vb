@@ -114,6 +114,15 @@ Namespace My
                 Return CType(Me("FernwartungURL"),String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8080/")>  _
+        Public ReadOnly Property UpdateURL() As String
+            Get
+                Return CType(Me("UpdateURL"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
