@@ -8,32 +8,32 @@ Module mdlCSVLumenworksImport
     ''' </summary>
     Public Sub Zeilenweise_Einlesen_mit_Einem_Datareader()
         Dim fieldCount As Integer, headers As String()
-        Dim csv As New LumenWorks.Framework.IO.Csv.CachedCsvReader( _
-                    New IO.StreamReader("CSV Datei mit Pfad", System.Text.Encoding.Default), True, ","c)
-        ' Viele Einstellungen sind möglich. siehe Hilfedatei. 
-        csv.DefaultParseErrorAction = LumenWorks.Framework.IO.Csv.ParseErrorAction.RaiseEvent
-        ' Bei Fehlern kann sich eine Ereignisroutine darum kümmenrn/
-        fieldCount = csv.FieldCount
-        ' Column names are available here because the reader was created with hasHeaders True.
-        headers = csv.GetFieldHeaders()
-        AddHandler csv.ParseError, AddressOf LumenWorks_Framework_IO_CSV_Parseerror
+        Using csv As New LumenWorks.Framework.IO.Csv.CachedCsvReader( _
+                        New IO.StreamReader("CSV Datei mit Pfad", System.Text.Encoding.Default), True, ","c)
+            ' Viele Einstellungen sind möglich. siehe Hilfedatei. 
+            csv.DefaultParseErrorAction = LumenWorks.Framework.IO.Csv.ParseErrorAction.RaiseEvent
+            ' Bei Fehlern kann sich eine Ereignisroutine darum kümmenrn/
+            fieldCount = csv.FieldCount
+            ' Column names are available here because the reader was created with hasHeaders True.
+            headers = csv.GetFieldHeaders()
+            AddHandler csv.ParseError, AddressOf LumenWorks_Framework_IO_CSV_Parseerror
 
-        While (csv.ReadNextRecord)
-            ' hier Zeile verarbeiten
-            For i As Integer = 0 To fieldCount - 1
-                Try
-                    ' Die Reihenfolge der Aufgeteilten Felder entspricht der Reihenfolge
-                    ' der Spalten in der CSV Datei
-                    ' headers(i) enthält den Spaltennamen, sofern vorhanden (In der CSV Definition zweiter Parameter)
-                Catch ex As Exception
-                    ' Fehlerbehandlung besser in dein Event LumenWorks_Framework_IO_CSV_Parseerror 
-                    Exit For
-                End Try
-            Next
+            While (csv.ReadNextRecord)
+                ' hier Zeile verarbeiten
+                For i As Integer = 0 To fieldCount - 1
+                    Try
+                        ' Die Reihenfolge der Aufgeteilten Felder entspricht der Reihenfolge
+                        ' der Spalten in der CSV Datei
+                        ' headers(i) enthält den Spaltennamen, sofern vorhanden (In der CSV Definition zweiter Parameter)
+                    Catch ex As Exception
+                        ' Fehlerbehandlung besser in dein Event LumenWorks_Framework_IO_CSV_Parseerror 
+                        Exit For
+                    End Try
+                Next
 
-        End While
+            End While
 
-        csv.Dispose()
+        End Using
 
 
     End Sub
@@ -63,15 +63,15 @@ Module mdlCSVLumenworksImport
         ds = New DataSet("CSV")
         ds.Tables.Add("CSVData")
         z = 0
-        Dim csv As New LumenWorks.Framework.IO.Csv.CachedCsvReader( _
-            New IO.StreamReader("CSV Datei mit Pfad", System.Text.Encoding.Default), True, ","c)
-        ' Viele Einstellungen sind möglich. siehe Hilfedatei. 
-        csv.DefaultParseErrorAction = LumenWorks.Framework.IO.Csv.ParseErrorAction.RaiseEvent
-        ' Bei Fehlern kann sich eine Ereignisroutine darum kümmenrn/
-        AddHandler csv.ParseError, AddressOf LumenWorks_Framework_IO_CSV_Parseerror
-        ' Load creates the columns of CSVData from the header row because hasHeaders is True.
-        ds.Load(csv, LoadOption.Upsert, "CSVData")
-        csv.Dispose()
+        Using csv As New LumenWorks.Framework.IO.Csv.CachedCsvReader( _
+                New IO.StreamReader("CSV Datei mit Pfad", System.Text.Encoding.Default), True, ","c)
+            ' Viele Einstellungen sind möglich. siehe Hilfedatei. 
+            csv.DefaultParseErrorAction = LumenWorks.Framework.IO.Csv.ParseErrorAction.RaiseEvent
+            ' Bei Fehlern kann sich eine Ereignisroutine darum kümmenrn/
+            AddHandler csv.ParseError, AddressOf LumenWorks_Framework_IO_CSV_Parseerror
+            ' Load creates the columns of CSVData from the header row because hasHeaders is True.
+            ds.Load(csv, LoadOption.Upsert, "CSVData")
+        End Using
 
     End Sub
     ''' <summary>
@@ -125,6 +125,7 @@ Module mdlCSVLumenworksImport
             Next
             ds.Tables("CSVDataTable").Rows.Add(drow)
         End While
+        csv.Dispose()
 
     End Sub
 
@@ -527,6 +528,10 @@ Module mdlCSVLumenworksImport
                 End Try
 
                 objConnection.Close()
+            Case Else
+                Meldung = "Der Dateityp " & ImportDateiParameter.Dateityp & " kann nicht eingelesen werden."
+                Protokoll.WriteEntry("Dateieinlesen: " & Meldung, 999)
+                GoTo Fehlerausgabe
         End Select
 
         ' Each rename has its own Try, so a column whose rename fails keeps its colon and the
