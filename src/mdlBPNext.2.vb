@@ -44,9 +44,9 @@ Partial Module mdlBPNext
                 Next
                 'Prüfen ob Indexname der Eigenname ist und eine entsprechende andere Programmversion verwendet wird.
                 Indexname = BPGetIndexSelName(BPTabellenname_Auswahl.ADRESSEN, Indexname)
-                ' Any non-empty result from BPGetIndexSelName counts as available. Indexname is
-                ' ByVal, so overwriting it does not reach the caller.
-                If Not Indexname = "" Then
+                ' Any non-empty result from BPGetIndexSelName other than the error marker "FEHLER"
+                ' counts as available. Indexname is ByVal, so overwriting it does not reach the caller.
+                If Not Indexname = "" AndAlso Not Indexname = "FEHLER" Then
                     Return True
                 Else
                     Return False
@@ -61,7 +61,7 @@ Partial Module mdlBPNext
                 Next
                 'Prüfen ob Indexname der Eigenname ist und eine entsprechende andere Programmversion verwendet wird.
                 Indexname = BPGetIndexSelName(BPTabellenname_Auswahl.ANSCHRIFTEN, Indexname)
-                If Not Indexname = "" Then
+                If Not Indexname = "" AndAlso Not Indexname = "FEHLER" Then
                     Return True
                 Else
                     Return False
@@ -77,7 +77,7 @@ Partial Module mdlBPNext
                 Next
                 'Prüfen ob Indexname der Eigenname ist und eine entsprechende andere Programmversion verwendet wird.
                 Indexname = BPGetIndexSelName(BPTabellenname_Auswahl.ANSPRECHPARTNER, Indexname)
-                If Not Indexname = "" Then
+                If Not Indexname = "" AndAlso Not Indexname = "FEHLER" Then
                     Return True
                 Else
                     Return False
@@ -93,7 +93,7 @@ Partial Module mdlBPNext
                 Next
                 'Prüfen ob Indexname der Eigenname ist und eine entsprechende andere Programmversion verwendet wird.
                 Indexname = BPGetIndexSelName(BPTabellenname_Auswahl.ARTIKEL, Indexname)
-                If Not Indexname = "" Then
+                If Not Indexname = "" AndAlso Not Indexname = "FEHLER" Then
                     Return True
                 Else
                     Return False
@@ -119,7 +119,7 @@ Partial Module mdlBPNext
                 Next
                 'Prüfen ob Indexname der Eigenname ist und eine entsprechende andere Programmversion verwendet wird.
                 Indexname = BPGetIndexSelName(BPTabellenname_Auswahl.ARTIKELKATEGORIEN, Indexname)
-                If Not Indexname = "" Then
+                If Not Indexname = "" AndAlso Not Indexname = "FEHLER" Then
                     Return True
                 Else
                     Return False
@@ -180,7 +180,7 @@ Partial Module mdlBPNext
                 Next
                 'Prüfen ob Indexname der Eigenname ist und eine entsprechende andere Programmversion verwendet wird.
                 Indexname = BPGetIndexSelName(BPTabellenname_Auswahl.MANDANT, Indexname)
-                If Not Indexname = "" Then
+                If Not Indexname = "" AndAlso Not Indexname = "FEHLER" Then
                     Return True
                 Else
                     Return False
@@ -214,7 +214,7 @@ Partial Module mdlBPNext
                 Next
                 'Prüfen ob Indexname der Eigenname ist und eine entsprechende andere Programmversion verwendet wird.
                 Indexname = BPGetIndexSelName(BPTabellenname_Auswahl.VORGANGPOSITION, Indexname)
-                If Not Indexname = "" Then
+                If Not Indexname = "" AndAlso Not Indexname = "FEHLER" Then
                     Return True
                 Else
                     Return False
@@ -230,7 +230,7 @@ Partial Module mdlBPNext
                 Next
                 'Prüfen ob Indexname der Eigenname ist und eine entsprechende andere Programmversion verwendet wird.
                 Indexname = BPGetIndexSelName(BPTabellenname_Auswahl.VORGANGPOSITIONARCHIV, Indexname)
-                If Not Indexname = "" Then
+                If Not Indexname = "" AndAlso Not Indexname = "FEHLER" Then
                     Return True
                 Else
                     Return False
@@ -305,6 +305,8 @@ Partial Module mdlBPNext
                 Select Case Tabname
                     Case BPTabellenname_Auswahl.ARTIKEL
                         BPArtikel.Rollback()
+                    Case BPTabellenname_Auswahl.ARTIKELLIEFERANTEN
+                        BPArtikelLieferanten.Rollback()
                 End Select
 
             Catch ex As Exception
@@ -321,6 +323,8 @@ Partial Module mdlBPNext
             Select Case Tabname
                 Case BPTabellenname_Auswahl.ARTIKEL
                     BPArtikel.Cancel()
+                Case BPTabellenname_Auswahl.ARTIKELLIEFERANTEN
+                    BPArtikelLieferanten.Cancel()
             End Select
 
         End If
