@@ -80,7 +80,7 @@ Partial Module mdlBPNext
                             BPArtikel.Post()
                         Catch ex As Exception
                             BPArtikel.Cancel()
-                            Return Erg
+                            Return False
                         End Try
                     End If
                 Else
@@ -108,8 +108,8 @@ Partial Module mdlBPNext
                     BPArtikel.SetKey()
                     BPARTIKEL_ARTNR.AsString = BPVorgangposition_ArtNr.Text
 
-                    ' Lines whose article is not found are not added, so they keep their old line
-                    ' and position numbers.
+                    ' Lines whose article is not found (e.g. text lines) are added with the sort
+                    ' value 0, so they are renumbered with the others.
                     If BPArtikel.GotoKey Then
                         ' Pads the sort value to three digits so that string order in the
                         ' SortedDictionary matches numeric order, e.g. 7 gives "007-3" and 12
@@ -127,6 +127,8 @@ Partial Module mdlBPNext
                         ' The value holds "Zeilennr|ArtNr" so the second pass can find the line
                         ' again through the ArtNr index.
                         myData.Add(myKey, BPVorgangPosition.Fields.Item("Zeilennr").Text & "|" & BPVorgangposition_ArtNr.Text)
+                    Else
+                        myData.Add("000-" & BPVorgangPosition.Fields.Item("Zeilennr").Text, BPVorgangPosition.Fields.Item("Zeilennr").Text & "|" & BPVorgangposition_ArtNr.Text)
                     End If
                     BPVorgangPosition.Next()
                 End While
@@ -292,7 +294,7 @@ Partial Module mdlBPNext
     End Function
     ''' <summary>
     ''' Sets the article's change date one hour before now, e.g. 14:30 becomes 13:30. Returns False
-    ''' if the record cannot be locked for editing.
+    ''' if the record cannot be locked for editing or saved.
     ''' </summary>
     <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Naming", "CA1726")> Public Function BPSetSatzDatum_Now(ByVal Tab As BPTabellenname_Auswahl) As Boolean 'Now
         Dim Erg As Boolean, myDate As Date, myAendDat As Date, myErstBzr As String
@@ -309,6 +311,7 @@ Partial Module mdlBPNext
                         BPArtikel.Post()
                     Catch ex As System.Exception
                         BPArtikel.Cancel()
+                        Return False
                     End Try
                 Else
                     Return False
