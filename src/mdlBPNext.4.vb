@@ -139,7 +139,7 @@ Partial Module mdlBPNext
         BPKontenplan.Fields.Item("KtoNr").AsString = BktoNr
         ' An existing account only gets empty Suchbeg and Bez filled in, and existing values stay
         ' as they are. The account number is returned even if these edits fail, because such
-        ' errors are only logged.
+        ' errors are only logged and the edit is cancelled.
         If BPKontenplan.GotoKey Then
 
             Try
@@ -150,6 +150,7 @@ Partial Module mdlBPNext
                 End If
             Catch ex As Exception
                 Protokoll.WriteErrorEntry("BPKontenplan Suchbeg editieren: " & ex.Message)
+                BPKontenplan.Cancel()
             End Try
 
             Try
@@ -161,6 +162,7 @@ Partial Module mdlBPNext
                 End If
             Catch ex As Exception
                 Protokoll.WriteErrorEntry("BPKontenplan Bez editieren: " & ex.Message)
+                BPKontenplan.Cancel()
             End Try
 
             Return (BktoNr)

@@ -213,6 +213,7 @@ Partial Module mdlBPNext
                 Case BPTabellenname_Auswahl.VORGANGPOSITION
                     Feldverweis = BPVorgangPosition.Fields(Feldname).Text
                 Case BPTabellenname_Auswahl.VORGANGPOSITIONARCHIV
+                    Feldverweis = BPVorgangpositionArchiv.Fields(Feldname).Text
                 Case BPTabellenname_Auswahl.VERSAND
                     Feldverweis = BPVersand.Fields(Feldname).Text
                 Case BPTabellenname_Auswahl.VERSANDARCHIV
