@@ -41,7 +41,7 @@ Partial Public Class frmHauptform
         Try
             AnzeigeFormular.Left = 0
             AnzeigeFormular.Top = Menuleiste.Height
-            AnzeigeFormular.Height = Me.Height + Menuleiste.Height
+            AnzeigeFormular.Height = Me.Height - Menuleiste.Height
             AnzeigeFormular.Width = Me.Width
             AnzeigeFormular.Refresh()
         Catch ex As Exception

@@ -189,6 +189,20 @@ Public Class HauptformTests
         Assert.Equal({"ABC_11_CSV_GESAMT_OP.zip", "ABC_BILDER_WEB_B.zip", "ABC_BILDZ_WEB_GESAMT.zip", "ABC_DOKUMENTE.zip", "ABC_DOKZ_GESAMT.zip"}, Vorschlaege)
     End Sub
 
+    ' The display area starts below the menu and ends with the window.
+    <Fact>
+    Public Sub Groessenaenderung_AnzeigeReichtBisZumFensterende()
+        Dim F As frmHauptform = Oeffnen()
+        AnzeigeFormular = New Form With {.TopLevel = False}
+        Try
+            F.Height = 640
+            Assert.Equal({F.Menuleiste.Height, F.Height}, {AnzeigeFormular.Top, AnzeigeFormular.Bottom})
+        Finally
+            AnzeigeFormular.Dispose()
+            AnzeigeFormular = Nothing
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Hilfedatei_Fehlt_Meldung()
         Dim F As frmHauptform = Oeffnen()
