@@ -34,6 +34,10 @@ Partial Public Class frmHauptform
         Dim _Gesamtzeit As New Stopwatch()
         Dim Index As Integer = 0
 
+        ' Off until Buttonende: the wait loops below handle clicks, and a second run would clear the
+        ' index table and replace the workers while they still write to the dataset.
+        cmdKombinieren.Enabled = False
+
         '------------- Dataset aufbauen ------------------------------------
         PBarFortschritt.Value = 0
         lblPBarFortschritt.Visible = False
@@ -172,8 +176,8 @@ Partial Public Class frmHauptform
             txtStatus.Text = CStr(SHKDataset.Tables("ARTIKELMASSE").Rows.Count) & " Artikelmasse werden geprüft..." & vbNewLine & txtStatus.Text
             _stopwatch.Reset()
             _stopwatch.Start()
-            ' Set by the cancel button and checked before each step, so a cancel during one worker
-            ' also stops the later steps and the export.
+            ' Set by the cancel button or a worker's error and checked before each step, so a cancel
+            ' or an error during one worker also stops the later steps and the export.
             If Abbruch_angefordert Then GoTo Buttonende
 
             ' Assigning a new worker to the WithEvents field reattaches the Handles clauses to it,
@@ -328,6 +332,7 @@ Partial Public Class frmHauptform
 ' Every early exit ends here, so nothing is exported and the folder is not opened.
 Buttonende:
         System.Windows.Forms.Cursor.Current = Cursors.Default
+        cmdKombinieren.Enabled = True
     End Sub
 
 #End Region
@@ -519,6 +524,7 @@ Buttonende:
             If Not IsNothing(e.Error.InnerException) Then _
                 Meldung = Meldung & "InnerException: " & e.Error.InnerException.ToString & vbNewLine
             Protokoll.WriteErrorEntry("BGWArtikelmasse_RunWorkerCompleted: " & Meldung)
+            Abbruch_angefordert = True
 
             'Fenster "Protokoll" als Ordner öffnen 
             Call Protokollordneröffnen()

@@ -227,6 +227,7 @@ Partial Public Class frmHauptform
                 Meldung = Meldung & "InnerException: " & e.Error.InnerException.ToString() & vbNewLine
             End If
             Protokoll.WriteErrorEntry("BGWGruppen_RunWorkerCompleted: " & Meldung)
+            Abbruch_angefordert = True
             Protokollordneröffnen()
             MessageBox.Show(Meldung, "FEHLER", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, 0, False)
         ElseIf e.Cancelled Then
@@ -405,6 +406,7 @@ Partial Public Class frmHauptform
                 Meldung = Meldung & "InnerException: " & e.Error.InnerException.ToString() & vbNewLine
             End If
             Protokoll.WriteErrorEntry("BGWLangtexte_RunWorkerCompleted: " & Meldung)
+            Abbruch_angefordert = True
             Protokollordneröffnen()
             MessageBox.Show(Meldung, "FEHLER", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, 0, False)
         ElseIf e.Cancelled Then

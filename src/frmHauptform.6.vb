@@ -76,6 +76,7 @@ Partial Public Class frmHauptform
 
 
             Protokoll.WriteErrorEntry("BGWDokumente_RunWorkerCompleted: " & Meldung)
+            Abbruch_angefordert = True
             Protokollordneröffnen()
 
             MessageBox.Show(Meldung, "FEHLER", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, 0, False)

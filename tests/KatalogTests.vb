@@ -32,7 +32,7 @@ Public Class KatalogTests
     End Sub
 
     ' Wie ein Benutzer: gewählte Datei <Ordner>\ABC_CSV\ABC_CSV.zip, Kürzel ABC, Klick auf Kombinieren. Gibt den mit dem
-    ' Leser des Programms zurückgelesenen Export, ohne Export Nothing. Nur ein leerer Pfad gibt eine Meldung.
+    ' Leser des Programms zurückgelesenen Export, ohne Export Nothing. Mit angegebenem Pfad wird eine Meldung erwartet (leerer Pfad, Fehler).
     Private Function Kombinieren(Optional ByVal Waehrenddessen As Action(Of frmHauptform) = Nothing, Optional ByVal Pfad As String = Nothing) As DataTable
         Dim F As frmHauptform = Fenster()
         F.txtLokal_CSV.Text = If(Pfad, Path.Combine(Ordner, "ABC_CSV", "ABC_CSV.zip"))
@@ -139,6 +139,33 @@ Public Class KatalogTests
                                         If f.lblPBarFortschritt.Text.StartsWith("Artikelmasse") AndAlso Status = "" Then f.cmdAbbruch.PerformClick() : Status = f.txtStatus.Text
                                     End Sub))
         Assert.StartsWith("Abbruch bei Artikelmasse geklickt.", Status)
+        Assert.False(SHKDataset.Tables("ARTIKEL").Columns.Contains("WARENGRUPPEN_BEZ"))
+    End Sub
+
+    ' A second click while a worker runs starts no second run.
+    <Fact>
+    Public Sub ZweiterKlick_WaehrendDesLaufs_StartetNichtNeu()
+        Artikel(3)
+        Schreiben("artikelmasse", "Werksartikelnummer;Massangabe;Masswert;Masseinheit", "A1;DN;15;mm")
+        Dim Geklickt As Boolean = False
+        Dim Ergebnis = Kombinieren(Sub(f) AddHandler f.lblPBarFortschritt.TextChanged,
+                                       Sub()
+                                           If f.lblPBarFortschritt.Text.StartsWith("Artikelmasse") AndAlso Not Geklickt Then Geklickt = True : f.cmdKombinieren.PerformClick()
+                                       End Sub)
+        Assert.True(Geklickt)
+        Assert.Single(File.ReadAllLines(Logdatei).Where(Function(z) z.Contains("Tabelle Artikel wird nun exportiert.")))
+        Assert.Equal("15", CStr(Ergebnis.Rows(0)("MASSWERT_DN")))
+    End Sub
+
+    ' The dimensions worker fails (the file has no unit column): its error is shown, and nothing is combined further or exported.
+    <Fact>
+    Public Sub FehlerImWorker_StopptFolgendeSchritteUndExport()
+        Artikel(2)
+        Schreiben("artikelmasse", "Werksartikelnummer;Massangabe;Masswert", "A1;DN;15")
+        Schreiben("gruppen", "GRUPPENART;GRUPPENNUMMER;GRUPPENBEZEICHNUNG", "WG;W1;Rohre")
+        ' With a path given, Kombinieren awaits one dialog: here the worker's error.
+        Assert.Null(Kombinieren(Pfad:=Path.Combine(Ordner, "ABC_CSV", "ABC_CSV.zip")))
+        Assert.StartsWith("Ein Fehler ist bei BGWArtikelmasse aufgetreten.", Meldung)
         Assert.False(SHKDataset.Tables("ARTIKEL").Columns.Contains("WARENGRUPPEN_BEZ"))
     End Sub
 
