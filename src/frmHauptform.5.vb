@@ -82,12 +82,12 @@ Partial Public Class frmHauptform
             ' Assigning DBNull to a String throws, and so does a missing column. Both cases count
             ' as "no group" for this article.
             Try
-                WarengruppenID = rowArtikel("WARENGRUPPEN_ID")
+                WarengruppenID = CStr(rowArtikel("WARENGRUPPEN_ID")).Trim
             Catch ex As Exception
                 WarengruppenID = ""
             End Try
-            ' The ID is used as read, without trimming, so it must equal the trimmed group number
-            ' for the lookup to hit.
+            ' The ID is trimmed like the group number in the key, so blanks around it do not stop
+            ' the lookup.
             If WarengruppenID.Length > 0 Then
                 strGruppenKey = "WG_" & WarengruppenID
                 If htGruppen.ContainsKey(strGruppenKey) Then
@@ -98,7 +98,7 @@ Partial Public Class frmHauptform
             strPGBez = ""
             ProduktgruppenID = ""
             Try
-                ProduktgruppenID = rowArtikel("PRODUKTGRUPPEN_ID")
+                ProduktgruppenID = CStr(rowArtikel("PRODUKTGRUPPEN_ID")).Trim
             Catch ex As Exception
                 ProduktgruppenID = ""
             End Try
@@ -112,7 +112,7 @@ Partial Public Class frmHauptform
             strRGBez = ""
             RabattgruppenID = ""
             Try
-                RabattgruppenID = rowArtikel("RABATTGRUPPEN_ID")
+                RabattgruppenID = CStr(rowArtikel("RABATTGRUPPEN_ID")).Trim
             Catch ex As Exception
                 RabattgruppenID = ""
             End Try
@@ -126,7 +126,7 @@ Partial Public Class frmHauptform
             strBGBez = ""
             BonusgruppenID = ""
             Try
-                BonusgruppenID = rowArtikel("BONUSGRUPPEN_ID")
+                BonusgruppenID = CStr(rowArtikel("BONUSGRUPPEN_ID")).Trim
             Catch ex As Exception
                 BonusgruppenID = ""
             End Try
