@@ -265,6 +265,7 @@ Partial Public Class frmHauptform
 
             myReader.Close()
         End If
+        myCommand.Dispose()
     End Sub
     Private Sub DGV_Hersteller_ColumnBound(ByVal sender As Object, ByVal e As LightGrid.ColumnBoundEventArgs) Handles DGV_Hersteller.ColumnBound
         Dim Spaltenanzahl As Integer = 0
@@ -327,7 +328,7 @@ Partial Public Class frmHauptform
         oDialog.FileName = Datei
 
         If System.IO.File.Exists(txtLokal_CSV.Text) = True Then
-            oDialog.InitialDirectory = txtLokal_CSV.Text
+            oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLokal_CSV.Text)
         Else
             If txtLokal_CSV.Text.Trim = "" Then
                 oDialog.InitialDirectory = "C:\"
@@ -384,7 +385,7 @@ Partial Public Class frmHauptform
         oDialog.FileName = Datei
 
         If System.IO.File.Exists(txtLOKAL_BILD.Text) = True Then
-            oDialog.InitialDirectory = txtLOKAL_BILD.Text
+            oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLOKAL_BILD.Text)
         Else
             If txtLOKAL_BILD.Text.Trim = "" Then
                 oDialog.InitialDirectory = "C:\"
@@ -417,7 +418,7 @@ Partial Public Class frmHauptform
         oDialog.FileName = Datei
 
         If System.IO.File.Exists(txtLokal_Bild_ZO.Text) = True Then
-            oDialog.InitialDirectory = txtLokal_Bild_ZO.Text
+            oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLokal_Bild_ZO.Text)
         Else
             If txtLokal_Bild_ZO.Text.Trim = "" Then
                 oDialog.InitialDirectory = "C:\"
@@ -496,7 +497,7 @@ Partial Public Class frmHauptform
         oDialog.FileName = Datei
 
         If System.IO.File.Exists(txtLokal_Dok_ZO.Text) = True Then
-            oDialog.InitialDirectory = txtLokal_Dok_ZO.Text
+            oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLokal_Dok_ZO.Text)
         Else
             If txtLokal_Dok_ZO.Text.Trim = "" Then
                 oDialog.InitialDirectory = "C:\"
@@ -528,7 +529,7 @@ Partial Public Class frmHauptform
         oDialog.FileName = Datei
 
         If System.IO.File.Exists(txtLOKAL_Dok.Text) = True Then
-            oDialog.InitialDirectory = txtLOKAL_Dok.Text
+            oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLOKAL_Dok.Text)
         Else
             If txtLOKAL_Dok.Text.Trim = "" Then
                 oDialog.InitialDirectory = "C:\"

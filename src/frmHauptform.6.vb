@@ -251,6 +251,7 @@ Partial Public Class frmHauptform
         AFrmCheckforUpdates.WindowState = FormWindowState.Normal
 
         dr = AFrmCheckforUpdates.ShowDialog()
+        AFrmCheckforUpdates.Dispose()
 
     End Sub
 
