@@ -75,6 +75,8 @@ Module mdlSystemInfo
                 Dim Prozessor As String = String.Format("{0} - {1}", obj("Name"), obj("CurrentClockSpeed"))
                 Protokoll.WriteEntry("SysInfo: CPU: " & Replacestr(Prozessor, "  ", " "), 999)
             Next
+            objCollection.Dispose()
+            searcher.Dispose()
         Catch ex As Exception
         End Try
 
@@ -142,12 +144,14 @@ Module mdlSystemInfo
                 For Each objVar In objItem.Properties
                     Try
                         ' Exit For leaves only the property loop. Each processor object adds its
-                        ' AddressWidth once.
-                        If objVar.Name.Contains("AddressWidth") Then Meldung &= CStr(objVar.Value) & " Bit Betriebssystem" : Exit For
+                        ' AddressWidth once, as a line of its own.
+                        If objVar.Name.Contains("AddressWidth") Then Meldung &= CStr(objVar.Value) & " Bit Betriebssystem" & vbNewLine : Exit For
                     Catch ex As Exception
                     End Try
                 Next
             Next
+            objCol.Dispose()
+            objsearcher.Dispose()
 
         Catch excas As Exception
             ' On failure, the error text replaces any partial result.
@@ -174,10 +178,9 @@ Module mdlSystemInfo
             oDisk = New ManagementObject("Win32_LogicalDisk.DeviceID=""" & LWBuchstabe &
                                          ":""")
             oDisk.Get()
-            ' If any of the four properties is null, ToString throws and the whole result stays
-            ' empty.
+            ' If any of the three properties is null, ToString throws and the whole result stays
+            ' empty. A logical disk has no manufacturer.
             Resultat = "HDD (" & LWBuchstabe & ":\) SerNr: " & oDisk("VolumeSerialNumber").ToString &
-                        " Hersteller: " & oDisk("Manufacturer").ToString &
                         " Name: " & oDisk("Name").ToString &
                         " SystemName: " & oDisk("SystemName").ToString
         Catch ex As Exception
@@ -203,6 +206,7 @@ Module mdlSystemInfo
             Next
         Catch ex As Exception
         End Try
+        searcher.Dispose()
         ' Removes the last line break so the result can be logged as a single entry.
         If Resultat.EndsWith(vbNewLine) Then Resultat = Left$(Resultat, Resultat.Length - vbNewLine.Length)
 
