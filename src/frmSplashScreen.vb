@@ -309,10 +309,12 @@ Public NotInheritable Class frmSplashScreen
         End If
 
         Dim protname As String = "\Protokoll"
-        ' Now.ToString contains ':' in the time part, which Windows file names do not allow, so
-        ' ':' is replaced by '-'. Each start gets a new file, unique to the second.
+        ' Now.ToString contains ':' in the time part, which Windows file names do not allow, and
+        ' may contain '/' in the date, a path separator: both are replaced by '-'. Each start gets
+        ' a new file, unique to the second.
         protname = protname + " " + Now.ToString + ".txt"
         protname = Replacestr(protname, ":", "-")
+        protname = Replacestr(protname, "/", "-")
 
         'wenn im Common AppData allgemein_Config.CommonAppDataFolder + "\Protokoll" kein Verzeichnis Protokoll existiert, dann anlegen
         If Not System.IO.Directory.Exists(CommonAppDataFolder + "\Protokoll") Then
