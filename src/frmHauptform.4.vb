@@ -34,10 +34,6 @@ Partial Public Class frmHauptform
         Dim _Gesamtzeit As New Stopwatch()
         Dim Index As Integer = 0
 
-        ' Off until Buttonende: the wait loops below handle clicks, and a second run would clear the
-        ' index table and replace the workers while they still write to the dataset.
-        cmdKombinieren.Enabled = False
-
         '------------- Dataset aufbauen ------------------------------------
         PBarFortschritt.Value = 0
         lblPBarFortschritt.Visible = False
@@ -108,6 +104,10 @@ Partial Public Class frmHauptform
             Index += 1
         Next
         Protokoll.WriteEntry("Zeit zum Einlesen der Werksartikelnummer in eine Hashtabelle: " & _stopwatch.ElapsedMilliseconds.ToString() & " ms", 999)
+
+        ' Off until Buttonende: the wait loops below handle clicks, and a second run would clear the
+        ' index table and replace the workers while they still write to the dataset.
+        cmdKombinieren.Enabled = False
 
         'Dateiendungen, um aus dem Hauptordner die entsprechende Datei laden zu können:
         Dateiliste.Clear()
