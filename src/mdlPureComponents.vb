@@ -104,7 +104,7 @@ Module mdlPureComponents
     Arr_Ctl = AllControls(frm)
     'Von rückwärts, um auch irgendwelche Datumsfelder (die oftmals doppelt vorhanden sind) zu löschen
     For i = Arr_Ctl.Count - 1 To 0 Step -1
-      STR_Eintrag = CType(Arr_Ctl(i), Control).Tag.ToString()
+      STR_Eintrag = StringNotNothing(CType(Arr_Ctl(i), Control).Tag, "")
       STRSpalte = CType(Arr_Ctl(i), Control).Name.ToString
       If InStr(STR_Eintrag.ToLower, "indirekt") > 0 Then  'indirekt bedeutet, die Werte stehen nicht direkt in der Datenbank
         ' Removing at index i leaves the indices 0 to i-1, which are still to be visited,
@@ -126,7 +126,7 @@ Module mdlPureComponents
 
     ' The loop below reads values from the same hash by the same name suffix, so the keys added
     ' above must match those suffixes exactly.
-    FBGetMultipleDataSQL("BPPARAMETER", 0)
+    FBGetMultipleDataSQL(Tabellenname, Tabellenid, FBCon)
     For Each ctl In Arr_Ctl
       If InStr(StringNotNothing(CType(ctl, Control).Tag, "").ToLower, "indirekt") <= 0 Then
         If CType(ctl, Control).Name.StartsWith("txt", StringComparison.CurrentCultureIgnoreCase) = True Then
@@ -207,17 +207,19 @@ Module mdlPureComponents
       ElseIf CType(ctl, Control).Name.StartsWith("txt", StringComparison.CurrentCultureIgnoreCase) = True Then  'falls alle txt-Elemente mit dem Namen txt beginnen
         If CType(ctl, Control).GetType.ToString = "PureComponents.EntrySet.Controls.EditBox" Then
           strAuswahl = Replacestr(CType(ctl, PureComponents.EntrySet.Controls.EditBox).Text, "'", "''") 'Für Insert
+        ElseIf CType(ctl, Control).GetType.ToString = "PureComponents.EntrySet.Controls.RichEditBox" Then
+          strAuswahl = Replacestr(CType(ctl, PureComponents.EntrySet.Controls.RichEditBox).TextFormatted, "'", "''") 'Für Insert
         Else
           strAuswahl = Replacestr(CType(ctl, TextBox).Text, "'", "''") 'Für Insert
         End If
         STR_Sql = STR_Sql & BSource.DataMember & "." & Mid(CType(ctl, Control).Name, 4) & " = '" & strAuswahl & "',"
       ElseIf CType(ctl, Control).Name.StartsWith("nud", StringComparison.CurrentCultureIgnoreCase) = True Then
         If CType(ctl, Control).GetType.ToString = "PureComponents.EntrySet.Controls.SpinEditBox" Then
-          strAuswahl = CType(ctl, PureComponents.EntrySet.Controls.SpinEditBox).Text 'Für Insert
+          strAuswahl = CType(ctl, PureComponents.EntrySet.Controls.SpinEditBox).Value.ToString(Globalization.CultureInfo.InvariantCulture) 'Für Insert
         Else
-          strAuswahl = CType(ctl, NumericUpDown).Text 'Für Insert
+          strAuswahl = CType(ctl, NumericUpDown).Value.ToString(Globalization.CultureInfo.InvariantCulture) 'Für Insert
         End If
-        ' The spin value is written as quoted text from Text, not from Value.
+        ' The spin value is written as quoted text from Value, with a point as decimal separator.
         STR_Sql = STR_Sql & BSource.DataMember & "." & Mid(CType(ctl, Control).Name, 4) & " = '" & strAuswahl & "',"
       ElseIf CType(ctl, Control).Name.StartsWith("chk", StringComparison.CurrentCultureIgnoreCase) = True Then
         If CType(ctl, Control).Name.StartsWith("chkListbox", StringComparison.CurrentCultureIgnoreCase) = False Then
@@ -237,16 +239,17 @@ Module mdlPureComponents
     ' At least one control must add an assignment. Otherwise this removes only the space after
     ' SET.
     STR_Sql = Microsoft.VisualBasic.Left(STR_Sql, Len(STR_Sql) - 1) ' Letztes Komma entfernen
-    ' Only the DataMember "bpparameter2" uses BPParameter2_ID; every other table is updated with
-    ' BPParameter_ID.
+    ' The DataMember "bpparameter2" uses BPParameter2_ID and "bpparameter" BPParameter_ID; every
+    ' other table is updated in the row with the ID of the BindingSource's current record.
     If BSource.DataMember.ToLower = "bpparameter2" Then
       STR_Sql = STR_Sql & " Where bpparameter2.id = " & BPParameter2_ID & ";"
-    Else
+    ElseIf BSource.DataMember.ToLower = "bpparameter" Then
       STR_Sql = STR_Sql & " Where bpparameter.id = " & BPParameter_ID & ";"
+    Else
+      STR_Sql = STR_Sql & " Where " & BSource.DataMember & ".id = " & CLng(BSource.Current("ID")) & ";"
     End If
 
-    FBExecuteSQLNonQuery(STR_Sql)
-    Return True
+    Return FBExecuteSQLNonQuery(STR_Sql)
   End Function
 
   ''' <summary>
@@ -310,9 +313,9 @@ Module mdlPureComponents
         STR_Sql = STR_Sql & Mid(CType(ctl, Control).Name, 4) & " = '" & strAuswahl & "',"
       ElseIf CType(ctl, Control).Name.StartsWith("nud", StringComparison.CurrentCultureIgnoreCase) = True Then
         If CType(ctl, Control).GetType.ToString = "PureComponents.EntrySet.Controls.SpinEditBox" Then
-          strAuswahl = CType(ctl, PureComponents.EntrySet.Controls.SpinEditBox).Text 'Für Insert
+          strAuswahl = CType(ctl, PureComponents.EntrySet.Controls.SpinEditBox).Value.ToString(Globalization.CultureInfo.InvariantCulture) 'Für Insert
         Else
-          strAuswahl = CType(ctl, NumericUpDown).Text 'Für Insert
+          strAuswahl = CType(ctl, NumericUpDown).Value.ToString(Globalization.CultureInfo.InvariantCulture) 'Für Insert
         End If
         STR_Sql = STR_Sql & Mid(CType(ctl, Control).Name, 4) & " = '" & strAuswahl & "',"
       ElseIf CType(ctl, Control).Name.StartsWith("chk", StringComparison.CurrentCultureIgnoreCase) = True Then
@@ -332,8 +335,7 @@ Module mdlPureComponents
     ' table.
     STR_Sql = STR_Sql & " Where " & Tabellenname & ".id = " & Tabellenid & ";"
 
-    FBExecuteSQLNonQuery(STR_Sql, FBCON)
-    Return True
+    Return FBExecuteSQLNonQuery(STR_Sql, FBCON)
 
   End Function
 
@@ -413,11 +415,12 @@ Module mdlPureComponents
       ElseIf CType(ctl, Control).Name.StartsWith("nud", StringComparison.CurrentCultureIgnoreCase) = True Then
         Feldname = "DBLVALUE"
         If CType(ctl, Control).GetType.ToString = "PureComponents.EntrySet.Controls.SpinEditBox" Then
-          Feldwert = CType(ctl, PureComponents.EntrySet.Controls.SpinEditBox).Text
+          Feldwert = CType(ctl, PureComponents.EntrySet.Controls.SpinEditBox).Value.ToString(Globalization.CultureInfo.InvariantCulture)
         Else
-          Feldwert = CType(ctl, NumericUpDown).Text
+          Feldwert = CType(ctl, NumericUpDown).Value.ToString(Globalization.CultureInfo.InvariantCulture)
         End If
-        ' The numeric value is written unquoted from the control's Text, exactly as displayed.
+        ' The numeric value is written unquoted from the control's Value, with a point as decimal
+        ' separator.
         ALLSQLFields = ALLSQLFields & Feldname & " = " & Feldwert
         FeldnameInProgrammParamTabelle = Mid(CType(ctl, Control).Name, 4).ToUpper
         ALLSQLFields = ALLSQLFields & " where paraname = '" & FeldnameInProgrammParamTabelle & "';"
@@ -474,8 +477,8 @@ Module mdlPureComponents
       FBCon = FB_Tabellen
     End If
 
-    ' The first error ends the loop and is only logged. The controls after it stay unloaded, and
-    ' the function still returns True.
+    ' The first error ends the loop and is logged. The controls after it stay unloaded, and the
+    ' function returns False.
     Try
       For Each ctl In AllControls(frm)
         If InStr(StringNotNothing(CType(ctl, Control).Tag, "").ToLower, "indirekt") > 0 Then
@@ -522,13 +525,14 @@ Module mdlPureComponents
               Try
                 CType(ctl, NumericUpDown).Value = CDec(FBGetProgrammParameter(FeldNameDB, FBProgramParameterType.DOUBLE, Tabellenname, FBCon))
               Catch ex
-                ' Only an exception whose message contains this German text resets the control to
-                ' its Minimum. Any other exception is swallowed, and the control keeps its
-                ' previous value.
-                If InStr(ex.Message, "ist für Value ungültig") > 0 Then
+                ' Only a value outside the control's range resets the control to its Minimum. Any
+                ' other exception goes on to the outer Catch.
+                If TypeOf ex Is ArgumentOutOfRangeException Then
                   ' Minimum is a Decimal and is converted to Integer before it is assigned back.
                   Dim minvalue As Integer = Convert.ToInt32(CType(ctl, NumericUpDown).Minimum)
                   CType(ctl, NumericUpDown).Value = minvalue
+                Else
+                  Throw
                 End If
               End Try
           End Select
@@ -545,6 +549,7 @@ Module mdlPureComponents
 
     Catch ex
       Protokoll.WriteErrorEntry("Ein Fehler ist im Modul: Formularfelder_Laden aufgetreten: " & ex.Message)
+      Return False
     End Try
     Return True
   End Function
@@ -592,7 +597,7 @@ Module mdlPureComponents
       NewSelIndex = selIndex + 1
       ' This keeps the selection about half a page below the top. For example, selIndex 30 with
       ' Drawedrows 10 gives NewSelIndex 31, and the grid scrolls to row 21.
-      If NewSelIndex < CType(PureLightgrid, PureComponents.EntrySet.Lists.LightGrid).Rows.Count - Drawedrows Then
+      If NewSelIndex < CType(PureLightgrid, PureComponents.EntrySet.Lists.LightGrid).Rows.Count - Drawedrows And NewSelIndex > Drawedrows Then
         CType(PureLightgrid, PureComponents.EntrySet.Lists.LightGrid).ScrollToRow(NewSelIndex - Drawedrows) 'Weiterblättern
       End If
     ElseIf (e.Delta > 0) Then
@@ -661,7 +666,7 @@ Module mdlPureComponents
       For IndexDatensatz = 0 To TempArray.Length - 1
         Temps = TempArray(IndexDatensatz)
         'Datensatz prüfen der Temp entspricht
-        If Temps.ToUpper.StartsWith("TEXT:" & lg.Columns(IndexSpalte).Text.ToUpper) = True Then
+        If Temps.ToUpper.StartsWith("TEXT:" & lg.Columns(IndexSpalte).Text.ToUpper & "@@@") = True Then
           FeldArray = Split(Temps, "@@@")
 
           'Länge der Spalte
