@@ -74,7 +74,7 @@ Partial Module mdlFBDatenbank
 
         ' This is read before gen_id so the generator can be compared with the highest number
         ' already stored.
-        Dim maxnr As Long = FBGetMaxNummer(UCase(Tabellenname), UCase(Tabellenfeld))
+        Dim maxnr As Long = FBGetMaxNummer(UCase(Tabellenname), UCase(Tabellenfeld), FBCON)
         id = 0
         Dim sqlTCMD As String = "SELECT gen_id(" & Generatorname & ", 1) AS id FROM Rdb$database"
 
@@ -97,11 +97,11 @@ Partial Module mdlFBDatenbank
         End Try
 
         FB_EXECUTE = False
-        ' gen_id has already advanced the generator. If stored numbers are higher, for example
-        ' from rows inserted with explicit values, the generator is pushed past the table maximum.
-        ' With maxnr 120 and a generator at 118, this sets the generator to 122. A -1 from a
-        ' failed gen_id skips this step.
-        If tbonr < maxnr And tbonr >= 0 Then
+        ' gen_id has already advanced the generator. If stored numbers are as high or higher, for
+        ' example from rows inserted with explicit values, the generator is pushed past the table
+        ' maximum. With maxnr 120 and a generator at 118 or 120, this sets the generator to 122 and
+        ' returns 122. A -1 from a failed gen_id skips this step.
+        If tbonr <= maxnr And tbonr >= 0 Then
             sqlTCMD = "SET GENERATOR " & Generatorname & " TO " & CStr(maxnr + 2) & ";"
 
             Cmd = New FbCommand(sqlTCMD, FBCON)
@@ -112,7 +112,8 @@ Partial Module mdlFBDatenbank
             End While
             FB_EXECUTE = True
             Try
-                tbonr = LongNotDBnull(Cmd.ExecuteScalar(), 0)
+                Cmd.ExecuteNonQuery()
+                tbonr = maxnr + 2
             Catch ex As Exception
                 Meldung = ex.Message & vbNewLine & GetCallingProcedure()
                 Try
@@ -313,7 +314,8 @@ Aufraeumen:
                 SQL_STRING = SQL_STRING & "TIMESTAMP"
 
             Case FBFeldtypen.BYTE
-                SQL_STRING = SQL_STRING & "BYTE"
+                ' Firebird has no BYTE type; SMALLINT holds 0 to 255.
+                SQL_STRING = SQL_STRING & "SMALLINT"
             Case FBFeldtypen.MEMO
                 SQL_STRING = SQL_STRING & "BLOB SUB_TYPE TEXT SEGMENT SIZE 20;"
         End Select
@@ -358,10 +360,9 @@ Aufraeumen:
     End Function
     Public Function FBCheckIfTableExists(ByVal Tabellenname As String, Optional ByVal FB_Connection As FbConnection = Nothing) As Boolean
         If IsNothing(FB_Connection) Then FB_Connection = FB_Tabellen
-        ' AND binds before OR. Rows with a NULL system flag pass without the view test; all other
-        ' rows need flag 0 and no view BLR.
+        ' User relations have a NULL or 0 system flag; views (with view BLR) are left out.
         Dim sqlstring As String _
-          = "select rdb$relation_name from rdb$relations where rdb$system_flag is null or rdb$system_flag = 0 and rdb$view_blr is null "
+          = "select rdb$relation_name from rdb$relations where (rdb$system_flag is null or rdb$system_flag = 0) and rdb$view_blr is null "
         Dim id As Integer = 0
         Dim sqlcommand As New FbCommand(sqlstring, FB_Connection)
         Dim ergebnis As Boolean = False

@@ -113,10 +113,9 @@ Partial Module mdlFBDatenbank
             While Myreader.Read
                 tempstr = Trim(CStr(Myreader("RDB$TRIGGER_NAME")))
                 If Feldname = "ALLE" Then
-                    ' InStr with Binary is a case-sensitive substring match. A shorter table name
-                    ' also matches triggers of longer names that start with it, such as "TG_ART"
-                    ' in "TG_ARTIKEL".
-                    If InStr(tempstr, "TG_" & UCase(Tabellenname), CompareMethod.Binary) > 0 Then
+                    ' InStr with Binary is a case-sensitive substring match. The trigger must also
+                    ' belong to the table, so "TG_ART" does not drop "TG_ARTIKEL" of table ARTIKEL.
+                    If InStr(tempstr, "TG_" & UCase(Tabellenname), CompareMethod.Binary) > 0 And Trim(StringNOTDBNull(Myreader("RDB$RELATION_NAME"), "")) = UCase(Tabellenname) Then
                         SQL_Tabelle = "DROP TRIGGER " & tempstr
                         FBExecuteSQLNonQuery(SQL_Tabelle, FB_Connection)
                     End If
@@ -139,8 +138,8 @@ Partial Module mdlFBDatenbank
         End Try
         myCommand1.Dispose()
 		FB_EXECUTE = False
-		LoadOK = True
-		' Always True, even when the reader could not be opened or a drop failed.
+		LoadOK = Not IsNothing(Myreader)
+		' False when the trigger list could not be read; True even when a drop failed.
 		Return LoadOK
     End Function
 
@@ -181,7 +180,7 @@ Partial Module mdlFBDatenbank
                     If InStr(tempstr, "G" & UCase(kurzname) & "_", CompareMethod.Binary) > 0 Then
                         SQL_Tabelle = "DROP SEQUENCE " & tempstr
                         Try
-                            myCommand1 = New FbCommand(SQL_Tabelle, FB_Tabellen)
+                            myCommand1 = New FbCommand(SQL_Tabelle, FB_Connection)
                             myCommand1.ExecuteNonQuery()
                             myCommand1.Dispose()
                         Catch ex As Exception
@@ -192,7 +191,7 @@ Partial Module mdlFBDatenbank
                     If InStr(tempstr, "G" & UCase(kurzname) & "_" & UCase(Feldname), CompareMethod.Binary) > 0 Then
                         SQL_Tabelle = "DROP SEQUENCE " & tempstr
                         Try
-                            myCommand1 = New FbCommand(SQL_Tabelle, FB_Tabellen)
+                            myCommand1 = New FbCommand(SQL_Tabelle, FB_Connection)
                             myCommand1.ExecuteNonQuery()
                             myCommand1.Dispose()
                         Catch ex As Exception
@@ -609,7 +608,12 @@ Partial Module mdlFBDatenbank
         ' The lock owner is stored as "user|computer|process id".
         param2.Value = My.User.Name & "|" & My.Computer.Name & "|" & Process.GetCurrentProcess.Id.ToString
 
-        myCMD.ExecuteNonQuery()
+        Try
+            myCMD.ExecuteNonQuery()
+        Catch
+            myCMD.Dispose()
+            Throw
+        End Try
         myCMD.Dispose()
         ' The stored procedure reports one or more affected rows when the lock was taken. An empty
         ' string means success.

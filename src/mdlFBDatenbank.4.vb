@@ -35,7 +35,12 @@ Partial Module mdlFBDatenbank
         para3.Direction = ParameterDirection.Output
         para1.Value = IDValue
         para2.Value = My.User.Name & "|" & My.Computer.Name & "|" & System.Diagnostics.Process.GetCurrentProcess.Id.ToString
-        fbcmd1.ExecuteNonQuery()
+        Try
+            fbcmd1.ExecuteNonQuery()
+        Catch
+            fbcmd1.Dispose()
+            Throw
+        End Try
         ' True only when the procedure reports at least one affected row through ROWCOUNT. Zero
         ' means nothing was deleted.
         If CInt(para3.Value) > 0 Then
@@ -70,7 +75,12 @@ Partial Module mdlFBDatenbank
         para3.Direction = ParameterDirection.Output
         para1.Value = IDVALUE
         para2.Value = My.User.Name & "|" & My.Computer.Name & "|" & System.Diagnostics.Process.GetCurrentProcess.Id.ToString
-        fbcmd1.ExecuteNonQuery()
+        Try
+            fbcmd1.ExecuteNonQuery()
+        Catch
+            fbcmd1.Dispose()
+            Throw
+        End Try
         ' True only when the procedure reports at least one released row. The same lock owner key
         ' as in FBDS_Loeschen is sent.
         If CInt(para3.Value) > 0 Then
@@ -95,7 +105,7 @@ Partial Module mdlFBDatenbank
         FBLOCK_ALLE_LOESEN = True
         ' Lists the user tables. Each one is then assumed to have LOCKINFO and LOCKDATETIME
         ' columns, because the UPDATE below names them on every table.
-        SQLCMD = "select rdb$relation_name from rdb$relations where rdb$system_flag is null or rdb$system_flag = 0 and rdb$view_blr is null "
+        SQLCMD = "select rdb$relation_name from rdb$relations where (rdb$system_flag is null or rdb$system_flag = 0) and rdb$view_blr is null "
 
         fbcmd1 = New FbCommand(SQLCMD, fbcon)
         Dim fbdr1 As FbDataReader = Nothing
@@ -123,8 +133,9 @@ Partial Module mdlFBDatenbank
             & Tablename & ".LOCKINFO='" _
             & Replace(Lockinfo, "'", "''") & _
             "';"
-            ' Each UPDATE runs while the table reader is still open on the same connection.
-            If FBExecuteSQLNonQuery(SQLCMD, fbcon) Then
+            ' Each UPDATE runs while the table reader is still open on the same connection. One
+            ' failed table keeps the result False.
+            If FBExecuteSQLNonQuery(SQLCMD, fbcon) And FBLOCK_ALLE_LOESEN Then
                 FBLOCK_ALLE_LOESEN = True
             Else
                 FBLOCK_ALLE_LOESEN = False
@@ -149,7 +160,7 @@ fberror:
         Dim fbdr1 As FbDataReader = Nothing ' Der Leser
         Dim WarrayL As New ArrayList ' die Liste mit den Locks
 
-        SQLCMD = "select rdb$relation_name from rdb$relations where rdb$system_flag is null or rdb$system_flag = 0 and rdb$view_blr is null "
+        SQLCMD = "select rdb$relation_name from rdb$relations where (rdb$system_flag is null or rdb$system_flag = 0) and rdb$view_blr is null "
         If IsNothing(fbcon) Then fbcon = FB_Tabellen
         fbcmd1 = New FbCommand(SQLCMD, fbcon)
         fbdr1 = fbcmd1.ExecuteReader()
@@ -162,9 +173,9 @@ fberror:
             SQLCMD = "SELECT " & Tablename & ".LOCKINFO, " _
             & Tablename & ".LOCKDATETIME FROM " _
             & Tablename & " WHERE (((" & Tablename & ".Lockdatetime) Is Not Null) AND ((" & Tablename & ".Lockinfo) Is Not Null));"
-            fbcmd1 = New FbCommand(SQLCMD, fbcon)
-            fbcmd1.CommandType = CommandType.TableDirect
-            Dim fbdr2 As FbDataReader = fbcmd1.ExecuteReader()
+            Dim fbcmd2 As FbCommand = New FbCommand(SQLCMD, fbcon)
+            fbcmd2.CommandType = CommandType.TableDirect
+            Dim fbdr2 As FbDataReader = fbcmd2.ExecuteReader()
             If IsNothing(fbdr2) = True Then
                 GoTo fberror
             End If
@@ -173,6 +184,8 @@ fberror:
                 ' owner key.
                 WarrayL.Add(CStr(fbdr2("Lockdatetime")) & "|" & CStr(fbdr2("Lockinfo")))
             End While
+            fbdr2.Close()
+            fbcmd2.Dispose()
         End While
         fbdr1.Close()
 fberror:

@@ -504,10 +504,9 @@ Partial Module mdlFBDatenbank
                     DirectCast(mdlAllgemein.ctl, NumericUpDown).Value = CDec(FBGetProgrammParameter(pname, FBProgramParameterType.DOUBLE, Tabellenname, FBCon))
                 Catch ex As Exception
                     Dim sMeldung As String = ex.Message
-                    ' Only this message text, as it appears in German exception messages, resets
-                    ' the control to its Minimum. Any other failure leaves the control's value as
-                    ' it was.
-                    If InStr(sMeldung, "ist für Value ungültig") > 0 Then
+                    ' A value outside the control's range resets the control to its Minimum. Any
+                    ' other failure leaves the control's value as it was.
+                    If TypeOf ex Is ArgumentOutOfRangeException Then
                         IntValue = CInt(DirectCast(mdlAllgemein.ctl, NumericUpDown).Minimum)
                         DirectCast(mdlAllgemein.ctl, NumericUpDown).Value = IntValue
                     End If

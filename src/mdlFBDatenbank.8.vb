@@ -81,9 +81,9 @@ Partial Module mdlFBDatenbank
                 ElseIf ctl.Name.StartsWith("nud", StringComparison.CurrentCultureIgnoreCase) Then
 
                     feldname = "DBLVALUE"
-                    Feldwert = CType(ctl, NumericUpDown).Text
+                    Feldwert = CType(ctl, NumericUpDown).Value.ToString(Globalization.CultureInfo.InvariantCulture)
 
-                    ' The numeric value goes into the SQL unquoted, as the NumericUpDown shows it.
+                    ' The numeric value goes into the SQL unquoted, with a dot as decimal separator.
                     Update_SQL &= feldname & " = " & Feldwert
 
                     Tag = Mid(ctl.Name, 4).ToUpper
@@ -124,8 +124,8 @@ Partial Module mdlFBDatenbank
                         Datum = CType(ctl, DateTimePicker).Value
                     End If
 
-                    ' The date is turned into text with the current culture's format.
-                    Update_SQL &= feldname & " = '" & Datum & "'"
+                    ' The date is turned into text in the form Firebird reads in any culture.
+                    Update_SQL &= feldname & " = '" & Datum.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
 
                     Tag = Mid(ctl.Name, 4).ToUpper
                     Update_SQL &= " where paraname = '" & Tag & "';"

@@ -92,7 +92,7 @@ Partial Module mdlFBDatenbank
     ''' <returns>Gibt ein Boolean zurück, das aussagt, ob die Datenbankverbindung erfolgreich aufgebaut bzw. verwendet werden kann.</returns>
     Public Function FBConnectToDatabase(ByVal CString As String) As Boolean
         ' Any existing connection object counts as usable, and its open state is not checked here.
-        ' Only the first call creates and opens the connection.
+        ' Only the first successful call keeps the connection; a failed one is dropped again.
         If IsNothing(FB_Tabellen) = False Then Return True
         Try
 
@@ -108,6 +108,7 @@ Partial Module mdlFBDatenbank
                 Meldung = Meldung & vbNewLine & "Beim Einsatz eines Firebird Servers prüfen Sie bitte, ob der Serverdienst gestartet ist."
             End If
             Meldung = Meldung & vbNewLine & ex.Message & vbNewLine & GetCallingProcedure()
+            FB_Tabellen = Nothing
             Try
                 Protokoll.WriteErrorEntry("FBConnectToDatabase: " & Meldung)
             Catch ex2 As Exception
@@ -136,7 +137,7 @@ Partial Module mdlFBDatenbank
         If IsNothing(FBCON) Then FBCON = FB_Tabellen
         If IsNothing(DatasetBezeichnung) Then DatasetBezeichnung = FBDataset
         ' A complete SQL_Ausdruck takes precedence, and WhereKlausel is then ignored. Tabellenname
-        ' is still needed, because it names the DataTable and the post-processing loop.
+        ' is still needed, because it names the DataTable unless DatasetTablename is given.
         If SQL_Ausdruck = "" Then
             SQLSTRING = "Select * From " & Tabellenname
             If WhereKlausel <> "" Then SQLSTRING &= " " & WhereKlausel
@@ -149,6 +150,7 @@ Partial Module mdlFBDatenbank
         'Ein Command erzeugen
         Abfrage = New FirebirdSql.Data.FirebirdClient.FbCommand(SQLSTRING, FBCON)
         'Kanal DataAdapterNummer zuweisen
+        If Not IsNothing(FBDataAdapter(DataAdapterNummer)) Then FBDataAdapter(DataAdapterNummer).SelectCommand.Dispose() : FBDataAdapter(DataAdapterNummer).Dispose()
         FBDataAdapter(DataAdapterNummer) = New FirebirdSql.Data.FirebirdClient.FbDataAdapter(Abfrage)
 
         ' AddWithKey also loads the primary key into the DataTable. FBDatasetSaveChanges needs
@@ -229,6 +231,7 @@ Retry:
         End Try
         Try
             Dim x As Integer
+            If DatasetTablename <> "" Then Tabellenname = DatasetTablename
             Dim maxx As Integer = DatasetBezeichnung.Tables(Tabellenname).Columns.Count - 1
             ' Int16 columns are given False as their default, so new rows start with 0 instead of
             ' DBNull. Errors in this loop are ignored, because the fill itself has already
@@ -300,13 +303,14 @@ Retry:
     ''' <param name="Tabellenname">Die Tabelle, aus der die Nummer ermittelt werden soll.</param>
     ''' <param name="Tabellenfeld">Das Feld, in dem die Nummer abgelegt ist.</param>
     ''' <returns>Ein Long, das angibt, welches die höchste belegte Datenbanknummer ist.</returns>
-    Public Function FBGetMaxNummer(ByVal Tabellenname As String, ByVal Tabellenfeld As String) As Long
+    Public Function FBGetMaxNummer(ByVal Tabellenname As String, ByVal Tabellenfeld As String, Optional ByVal FBCON As FirebirdSql.Data.FirebirdClient.FbConnection = Nothing) As Long
         Dim CMD As String
         Dim Abfrage As FirebirdSql.Data.FirebirdClient.FbCommand 'Ersatz für Cmd2
         Dim GibtZurueck As Long
         Dim Ziel As Integer = 0
+        If IsNothing(FBCON) Then FBCON = FB_Tabellen
         CMD = "select max(" & UCase(Tabellenname) & "." & UCase(Tabellenfeld) & ") from " & UCase(Tabellenname) & ";"
-        Abfrage = New FirebirdSql.Data.FirebirdClient.FbCommand(CMD, FB_Tabellen)
+        Abfrage = New FirebirdSql.Data.FirebirdClient.FbCommand(CMD, FBCON)
         Ziel = 0
         While FB_EXECUTE = True And Ziel < 500
             System.Threading.Thread.Sleep(10)

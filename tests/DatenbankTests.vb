@@ -42,7 +42,39 @@ Public Class DatenbankTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Abfrage("delete from APPPARAMETER where PARANAME starting with @p0", Praefix)
         Directory.Delete(Ordner, True)
+        If Zweite IsNot Nothing Then
+            Zweite.Close()
+            FbConnection.DropDatabase(Zweite.ConnectionString)
+        End If
     End Sub
+
+    ' A database of the case's own (dropped in Dispose), for a connection other than FB_Tabellen and tables of its own.
+    Private Zweite As FbConnection
+
+    Private Function ZweiteDatenbank(ByVal ParamArray Befehle As String()) As FbConnection
+        Verbinden()
+        Dim Csb As New FbConnectionStringBuilder(FBcsb.ToString) With {.Pooling = False, .Database = Path.Combine(Path.GetTempPath(), "prilavel-" & Guid.NewGuid.ToString("N") & ".fdb")}
+        ' FbConnection.CreateDatabase sends no role, so isql creates it with the admin role, as setup.sh does.
+        Using Isql As Process = Process.Start(New ProcessStartInfo("isql-fb", "-q") With {.UseShellExecute = False, .RedirectStandardInput = True})
+            Isql.StandardInput.WriteLine("create database '" & Csb.DataSource & "/" & Csb.Port & ":" & Csb.Database & "' user '" & Csb.UserID & "' password '" & Csb.Password & "' role 'RDB$ADMIN' default character set UTF8;")
+            Isql.StandardInput.Close()
+            Isql.WaitForExit()
+        End Using
+        Zweite = New FbConnection(Csb.ToString)
+        Zweite.Open()
+        For Each Befehl In Befehle
+            Using Cmd As New FbCommand(Befehl, Zweite)
+                Cmd.ExecuteNonQuery()
+            End Using
+        Next
+        Return Zweite
+    End Function
+
+    Private Function Zweite_Wert(ByVal SQL As String) As Object
+        Using Cmd As New FbCommand(SQL, Zweite)
+            Return Cmd.ExecuteScalar()
+        End Using
+    End Function
 
     ' The splash's steps after the licence check, up to its timer.
     <Fact>
@@ -86,6 +118,26 @@ Public Class DatenbankTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Verbindung_NachFehlversuch_ZweiterVersuchVerbindet()
+        Dim Verbindung As FbConnection = FB_Tabellen, Kennwort As String = Global.PrilaVel.My.MySettings.Default.FBKennwort
+        Try
+            Global.PrilaVel.My.MySettings.Default("FBKennwort") = "falsch"
+            FB_Tabellen = Nothing
+            FB_Database_Connectionstring()
+            Assert.False(FBConnectToDatabase(FBcsb.ToString()))
+            Global.PrilaVel.My.MySettings.Default("FBKennwort") = Kennwort
+            FB_Database_Connectionstring()
+            Assert.True(FBConnectToDatabase(FBcsb.ToString()))
+            Assert.Equal(ConnectionState.Open, FB_Tabellen.State)
+        Finally
+            Global.PrilaVel.My.MySettings.Default("FBKennwort") = Kennwort
+            FB_Database_Connectionstring()
+            If FB_Tabellen IsNot Verbindung AndAlso FB_Tabellen IsNot Nothing Then FB_Tabellen.Close()
+            FB_Tabellen = Verbindung
+        End Try
+    End Sub
+
     ' A missing parameter is created with its type's default; a stored value reads back as stored.
     <Fact>
     Public Sub Programmparameter_JederTyp_HinUndZurueck()
@@ -108,6 +160,76 @@ Public Class DatenbankTests
             Assert.Equal(0, Dialoge.Anzahl)
         End Using
         Assert.NotEqual("geheim", Abfrage("select STRINGVALUE from APPPARAMETER where PARANAME = @p0", Praefix & "PASSWORD"))
+    End Sub
+
+    ' Form fields are written to the parameter rows that loading them created.
+    <Fact>
+    Public Sub Formularfelder_ZahlMitNachkommastellen_Gespeichert()
+        Verbinden()
+        FBSetProgrammParameter(Praefix & "ZAHL", FBProgramParameterType.DOUBLE, 0)
+        Using Formular As New Form, Feld As New NumericUpDown With {.Name = "nud" & Praefix & "ZAHL", .DecimalPlaces = 2, .Maximum = 100000, .Value = 1234.5D}
+            Formular.Controls.Add(Feld)
+            FB_Formularfelder_Schreiben(Formular)
+        End Using
+        Assert.Equal(1234.5, FBGetProgrammParameter(Praefix & "ZAHL", FBProgramParameterType.DOUBLE))
+    End Sub
+
+    <Fact>
+    Public Sub Formularfelder_DatumBeiEnglischerKultur_Gespeichert()
+        Verbinden()
+        FBSetProgrammParameter(Praefix & "DATUM", FBProgramParameterType.DATE, #1/1/1900#)
+        Dim Kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Using Formular As New Form, Feld As New DateTimePicker With {.Name = "dtp" & Praefix & "DATUM", .Value = #3/4/2024 5:06:07 PM#}
+            Formular.Controls.Add(Feld)
+            Try
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+                FB_Formularfelder_Schreiben(Formular)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = Kultur
+            End Try
+        End Using
+        Assert.Equal(#3/4/2024 5:06:07 PM#, FBGetProgrammParameter(Praefix & "DATUM", FBProgramParameterType.DATE))
+    End Sub
+
+    ' A generator at or below the table's highest number is pushed past it, and the number returned is fresh.
+    <Fact>
+    Public Sub AutoInc_GeneratorUnterOderGleichMaximum_NeueNummer()
+        Dim Db As FbConnection = ZweiteDatenbank("create table NR (ID bigint not null primary key)", "create sequence GNR_ID", "insert into NR values (5)")
+        Assert.True(FBGetAutoInc("NR", "ID", "GNR_ID", Db) > 5)
+        Dim Naechste As Long = CLng(Zweite_Wert("select gen_id(GNR_ID, 0) from RDB$DATABASE")) + 1
+        Zweite_Wert("insert into NR values (" & Naechste & ")")
+        Assert.True(FBGetAutoInc("NR", "ID", "GNR_ID", Db) > Naechste)
+    End Sub
+
+    <Fact>
+    Public Sub Feld_TypByte_Angelegt()
+        Dim Db As FbConnection = ZweiteDatenbank("create table T (ID bigint not null primary key)")
+        Assert.True(FBCreateTableField("T", "WERT", FBFeldtypen.BYTE, True, 0, False, Db))
+        Assert.True(FBCheckIfFieldExists("T", "WERT", Db))
+    End Sub
+
+    <Fact>
+    Public Sub TriggerLoeschen_Alle_LaesstTabelleMitLaengeremNamen()
+        Dim Db As FbConnection = ZweiteDatenbank("create table ART (ID bigint)", "create table ARTIKEL (ID bigint)",
+            "create trigger TG_ART_ID for ART before insert as begin new.ID = 1; end",
+            "create trigger TG_ARTIKEL_ID for ARTIKEL before insert as begin new.ID = 1; end")
+        Assert.True(FBDeleteTrigger("ART", "ALLE", Db))
+        Assert.Equal(0, Zweite_Wert("select count(*) from RDB$TRIGGERS where RDB$TRIGGER_NAME = 'TG_ART_ID'"))
+        Assert.Equal(1, Zweite_Wert("select count(*) from RDB$TRIGGERS where RDB$TRIGGER_NAME = 'TG_ARTIKEL_ID'"))
+    End Sub
+
+    <Fact>
+    Public Sub GeneratorenLoeschen_AufGegebenerVerbindung()
+        Dim Db As FbConnection = ZweiteDatenbank("create sequence G" & Praefix & "ID")
+        Assert.True(FBDeleteGenerator("X", Praefix.TrimEnd("_"c), "ALLE", Db))
+        Assert.Equal(0, Zweite_Wert("select count(*) from RDB$GENERATORS where RDB$GENERATOR_NAME = 'G" & Praefix & "ID'"))
+    End Sub
+
+    <Fact>
+    Public Sub Locks_AlleLoesen_FehlerAufFruehererTabelle_False()
+        Dim Db As FbConnection = ZweiteDatenbank("create table OHNE (ID bigint)", "create table SPERREN (ID bigint, LOCKINFO varchar(100), LOCKDATETIME timestamp)",
+            "insert into SPERREN values (1, 'anwender|pc|42', '2024-03-04 05:06:07')")
+        Assert.False(FBLOCK_ALLE_LOESEN("anwender|pc|42", Db))
     End Sub
 
 End Class
