@@ -70,7 +70,7 @@ Module mdlBPKonstAdressen2
         BPAdressen2_LtzAend = BPAdressen2.Fields("LtzAend")
         BPAdressen2_Rabkz = BPAdressen2.Fields("Rabkz")
         BPAdressen2_ErstDat = BPAdressen2.Fields("ErstDat")
-        BPAdressen2_KontDurch = BPAdressen.Fields("KontDurch")
+        BPAdressen2_KontDurch = BPAdressen2.Fields("KontDurch")
         BPAdressen2_ValutaTg = BPAdressen2.Fields("ValutaTg")
         BPAdressen2_SktoTg1 = BPAdressen2.Fields("SktoTg1")
         BPAdressen2_SktoSz1 = BPAdressen2.Fields("SktoSz1")
@@ -112,8 +112,9 @@ Module mdlBPKonstAdressen2
     ''' <summary>
     ''' Returns the highest number in von1..bis1 plus one. When that range is filled up to bis1, it
     ''' continues from the highest number at or above von2. Example: von1 100, bis1 199, highest 150
-    ''' gives 151. Highest 199 with 5002 above von2 gives 5003. BPAdressen2 and its field handles
-    ''' must be initialised first.
+    ''' gives 151. Highest 199 with 5002 above von2 gives 5003, with none above von2 it gives von2.
+    ''' The range is lifted before returning. BPAdressen2 and its field handles must be initialised
+    ''' first.
     ''' </summary>
     Public Function BPgetNewLastAdrNr(ByVal von1 As String, ByVal bis1 As String, ByVal von2 As String) As Long
         Dim ALLEnr As Long
@@ -158,7 +159,7 @@ bereich_unbestimmt:
 
             ' The highest number reached bis1, so the first range counts as full and the search
             ' moves on to numbers from von2 upward.
-            If ALLEnr = CLng(bis1) Then
+            If bis1 <> "" AndAlso ALLEnr = CLng(bis1) Then
                 BPAdressen2.CancelRange()
                 BPAdressen2.First()
 
@@ -170,7 +171,7 @@ bereich_unbestimmt:
                 BPAdressen2.ApplyRange()
 
                 BPAdressen2.Last()
-                ALLEnr = BPAdressen2_AdrNr.Value
+                ALLEnr = If(IsNumeric(BPAdressen2_AdrNr.Value), BPAdressen2_AdrNr.Value, CLng(von2) - 1)
 
                 Meldung = "BPgetNewLastAdrNr: " & _
                 "Letzte gefundene Nummer war = Nummer bis1... Neue gefundene Nummer: " & ALLEnr.ToString
@@ -211,6 +212,7 @@ bereich_unbestimmt:
         End If
 
 nummer_ermittelt:
+        BPAdressen2.CancelRange()
 
         Meldung = "BPgetNewLastAdrNr: " & _
                 "endgültige Nummer, die neu vergeben wird: " & ALLEnr
@@ -266,7 +268,7 @@ nummer_ermittelt:
 
         'Suchlauf 2
         'Wenn die erste Nummerierung durch ist, Suchlauf ab von2 starten.
-        If gefundeneNr = 0 Or gefundeneNr = Val(bis1) Then
+        If gefundeneNr = 0 Then
             gefundeneNr = 0 'Sowas die Funktion vielleicht aufgerufen wird, obwohl schon alle Nummern vergeben sind.....
             For i = von2 To 99999999
                 BPAdressen2.EditKey()
