@@ -94,7 +94,7 @@ Module mdlBPKonstAnschriften2
     End Function
     ''' <summary>
     ''' Returns the AnsNr of the last record in the AdrNrAnsNr range for this AdrNr, plus 1. For
-    ''' example, if the last AnsNr is 7, it returns 8. The range stays applied on BPAnschriften2
+    ''' example, if the last AnsNr is 7, it returns 8, and with no record 1. The range is lifted
     ''' afterwards.
     ''' </summary>
     Public Function BPgetNewLastAnsNr(ByVal AdrNr As String) As Long
@@ -113,7 +113,8 @@ Module mdlBPKonstAnschriften2
             .Indices("AdrNrAnsNr").IndexFields("AnsNr").AsInteger = 99999
             .ApplyRange()
             .Last()
-            RueckGabe = CLng(.Fields("AnsNr").Value) + 1
+            RueckGabe = LongNotDBnull(.Fields("AnsNr").Value, 0) + 1
+            .CancelRange()
         End With
         BPgetNewLastAnsNr = RueckGabe
     End Function
