@@ -123,7 +123,7 @@ Module mdlBPKonstArtikelkategorien
         BPArtikelkategorien.Fields("ParentNr").AsInteger = 0
         BPArtikelkategorien.GotoKey()
 
-        While IntegerNotDBNull(BPArtikelkategorien.Fields("ParentNr").Value, 0) = 0
+        While Not BPArtikelkategorien.Eof And IntegerNotDBNull(BPArtikelkategorien.Fields("ParentNr").Value, 0) = 0
             HauptKats.Add(BPArtikelkategorien.Fields("Nr").Value)
             BPArtikelkategorien.Next()
         End While
