@@ -37,13 +37,13 @@ Module mdlBPKonstFreieTabelle
     Dim Meldung As String = ""
     For I = 0 To 1000
       Try
-        BPArtikelkategorien.Edit()
+        BPFreieTabelle(Tabelle).Edit()
         Meldung = ""
       Catch ex As Exception
-        BPArtikelkategorien.Cancel()
-        mdlAllgemein.Meldung = "(" & I.ToString & ") Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Artikelkategorien zu editieren." & Chr(13) & Chr(10)
+        BPFreieTabelle(Tabelle).Cancel()
+        mdlAllgemein.Meldung = "(" & I.ToString & ") Es gab einen Fehler beim Versuch einen Datensatz der Tabelle FreieTabelle" & Format(Tabelle, "000") & " zu editieren." & Chr(13) & Chr(10)
         mdlAllgemein.Meldung = mdlAllgemein.Meldung & ex.Message
-        Protokoll.WriteErrorEntry("BPArtikelkategorien_Edit: " & mdlAllgemein.Meldung)
+        Protokoll.WriteErrorEntry("BPFreieTabelle_Edit: " & mdlAllgemein.Meldung)
         If I = 1000 Then
           Meldung = mdlAllgemein.Meldung
           Exit For
