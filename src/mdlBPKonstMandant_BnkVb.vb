@@ -91,8 +91,8 @@ Module mdlBPKonstMandant_BnkVb
 		' The index is selected before SetKey, and the BLZ and KNr values assigned after it form
 		' the search key for GotoKey.
 		BPAdressen_BnkVb.Indices.Item("BlzKtoNr").Select()
-		BPAdressen_BnkVb.SetKey()
 		BPAdressen_BnkVb.First()
+		BPAdressen_BnkVb.SetKey()
 		BPAdressen_BnkVb.Fields.Item("BLZ").AsString = BPBankdaten.BLZ
 		BPAdressen_BnkVb.Fields.Item("KNr").AsString = BPBankdaten.KNr
 		If BPAdressen_BnkVb.GotoKey Then
@@ -117,12 +117,12 @@ Module mdlBPKonstMandant_BnkVb
 				Do Until BPAdressen_BnkVb.Eof = True
 					Try
 						BPAdressen_BnkVb.Edit()
+						BPAdressen_BnkVb.AutoSetSatzDatum = True
+						BPAdressen_BnkVb.Fields.Item("StdKz").Value = False
 					Catch ex As Exception
 						Meldung = "Ein Fehler ist aufgetreten: " & ex.Message
 						Protokoll.WriteErrorEntry("mdlShopConnect: " & Meldung)
 					End Try
-					BPAdressen_BnkVb.AutoSetSatzDatum = True
-					BPAdressen_BnkVb.Fields.Item("StdKz").Value = False
 					Try
 						BPAdressen_BnkVb.Post()
 					Catch ex As Exception
