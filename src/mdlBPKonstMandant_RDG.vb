@@ -141,8 +141,9 @@ Module mdlBPKonstMandant_RDG
         ' ErgebZusatz is RStelle without its first character: 12 gives 2, 18 gives 8, a single
         ' digit gives 0. Below 5 it is the power of ten whole units are rounded to (2 rounding up:
         ' 1234 -> 1300). Above 5, 10 minus it is the number of decimals kept (8: two decimals).
-        ' Exactly 5, or a Rundungsart other than 0, 1 or 2, matches no branch, so Rundpreis stays
-        ' 0 and only AddWert is returned.
+        ' Exactly 5, or a Rundungsart other than 0, 1 or 2, matches no branch, so the price stays
+        ' unrounded and only AddWert is added.
+        Rundpreis = Preis
         If Rundungsart = 2 And ErgebZusatz < 5 Then                                               'aufrunden
             Preis = Preis / 10 ^ ErgebZusatz
             Rundpreis = Math.Ceiling(Preis)
@@ -155,7 +156,7 @@ Module mdlBPKonstMandant_RDG
             ' last kept decimal: 12.344 with RStelle 18 -> 1234.4 -> 1235 -> 12.35, if 5 is
             ' allowed.
             ErgebZusatz = 10 - ErgebZusatz
-            Preis = Preis * 10 ^ ErgebZusatz
+            Preis = CDec(Preis) * CDec(10 ^ ErgebZusatz)
             Rundpreis = Math.Ceiling(Preis)
             Rundpreis = BPRunden_Ziffernprüfen(Rundpreis, RdgNr)
             Rundpreis = Rundpreis / 10 ^ ErgebZusatz
@@ -168,7 +169,7 @@ Module mdlBPKonstMandant_RDG
             Rundpreis = BPRunden_Ziffernprüfen(Rundpreis, RdgNr)
         ElseIf Rundungsart = 0 And ErgebZusatz > 5 Then
             ErgebZusatz = 10 - ErgebZusatz
-            Preis = Preis * 10 ^ ErgebZusatz
+            Preis = CDec(Preis) * CDec(10 ^ ErgebZusatz)
             Rundpreis = Math.Floor(Preis)
             Rundpreis = BPRunden_Ziffernprüfen(Rundpreis, RdgNr)
             Rundpreis = Rundpreis / 10 ^ ErgebZusatz
