@@ -25,7 +25,7 @@ Module mdlBPKonstVorgangArchiv_Vibl
     ''' </summary>
     Public Function BPVorgangArchiv_VIBL_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
 
-        If BPTabelleInitialisiert.Contains("VORGANG_VIBLS") Then
+        If BPTabelleInitialisiert.Contains("VORGANGARCHIV_VIBLS") Then
 
         Else
 
@@ -42,13 +42,13 @@ Module mdlBPKonstVorgangArchiv_Vibl
 
             BPVorgangArchiv_VIBL.First()
 
-            BPTabelleInitialisiert.Add("VORGANG_VIBLS")
+            BPTabelleInitialisiert.Add("VORGANGARCHIV_VIBLS")
 
         End If
 
-        If MitInit And Not BPTabelleInitialisiert.Contains("VORGANG_VIBLS_INIT") Then
+        If MitInit And Not BPTabelleInitialisiert.Contains("VORGANGARCHIV_VIBLS_INIT") Then
             BPKonstVorgangArchiv_VIBL_init()
-            BPTabelleInitialisiert.Contains("VORGANG_VIBLS_INIT")
+            BPTabelleInitialisiert.Add("VORGANGARCHIV_VIBLS_INIT")
         End If
 
         Return True
