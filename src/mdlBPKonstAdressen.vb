@@ -381,9 +381,10 @@ Module mdlBPKonstAdressen
             Protokoll.WriteEntry("Die IBAN wurde gefunden - die übrigen Werte der Bankverbindung werden nicht weiter kontrolliert.", 999)
         Else
             Protokoll.WriteEntryProcedure("Eine neue Bankverbindung mit " & BPAdressen_BankDaten.IBAN & ", " & BPAdressen_BankDaten.Bic & " wird eingetragen.", 999)
-            ' The address is put into edit mode before its nested bank rows change. The edit
-            ' is closed by the Post after the header fields are written.
-            BPAdressen_Edit()
+            ' The address is put into edit mode before its nested bank rows change, and nothing
+            ' is changed when that fails. The edit is closed by the Post after the header fields
+            ' are written.
+            If BPAdressen_Edit() <> "" Then Exit Sub
             BPAdressen_BnkVb.First()
             ' Clears the standard flag on every existing row, so the new row is the only one
             ' marked as standard afterwards.
