@@ -135,6 +135,7 @@ Module mdlBPKonstVorgang
           Meldung = "Fehler beim Versuch die Tabelle Vorgang(2) zu initialisieren." & vbNewLine & ex.Message
           Protokoll.WriteEntry("BPVorgang_Initialisieren: " & Meldung, 999)
           MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)
+          BPTabelleInitialisiert.Remove("VORGANG")
           Return False
         End Try
         CType(BPVorgang2, IAutoDataSet14).First()
