@@ -34,7 +34,7 @@ Module mdlBPKonstKalender
   End Function
   ''' <summary>
   ''' Adds a calendar entry unless one with the same KuInfo, start, end and all-day flag exists.
-  ''' Returns False when such an entry is found.
+  ''' Returns False when such an entry is found or none could be appended.
   ''' </summary>
   Public Function BPKalender_Eintrag(ByVal KuInfo As String, ByVal Startdat As DateTime, ByVal EndDat As DateTime, Optional ByVal GanzTagKz As Boolean = True) As Boolean
     Dim VorhandenKz As Boolean = False
@@ -74,7 +74,8 @@ Module mdlBPKonstKalender
           BPKalender.Cancel()
           meldung = "Es gab auch beim zweiten Versuch einen Fehler beim Versuch einen Datensatz an die Tabelle Kalender zu hängen." & ex1.Message
           Protokoll.WriteErrorEntry("BPKalender_Eintrag: " & meldung)
-          Exit Function
+          BPKalender.CancelRange()
+          Return False
         End Try
       End Try
       BPKalender.AutoSetSatzDatum = True
