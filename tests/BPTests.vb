@@ -10,6 +10,7 @@ Public Class BPTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        BPTransactionStarted = False
         Directory.Delete(Ordner, True)
     End Sub
 
@@ -182,6 +183,48 @@ Public Class BPTests
         Dim Erste = BPSepaMandate
         Assert.True(BPSepaMandate_Initialisieren())
         Assert.Same(Erste, BPSepaMandate)
+    End Sub
+
+    ' A failed write on the article suppliers drops the pending change, whether the client opened a
+    ' transaction or not (the stand-in opens none; the second round stands for a client that does).
+    <Fact>
+    Public Sub BPAppendDataError_Artikellieferanten_VerwirftAenderung()
+        NeuerClient()
+        BPArtikelLieferanten_Initialisieren()
+        Anlegen(BPArtikelLieferanten, "ArtNr", "A1", "AdrNr", "L1", "StdPreis", 10.0)
+        For Each Offen In {False, True}
+            Assert.True(BPStartTransaction(BPTabellenname_Auswahl.ARTIKELLIEFERANTEN))
+            BPTransactionStarted = Offen
+            BPArtikelLieferanten.First()
+            BPArtikelLieferanten.Edit()
+            BPArtikelLieferanten_StdPreis.Value = 99.0
+            Using New Antwort("Yes")
+                Assert.True(BPAppendDataError(BPTabellenname_Auswahl.ARTIKELLIEFERANTEN, "Schreibfehler"))
+            End Using
+            BPArtikelLieferanten.First()
+            Assert.Equal(10.0, CDbl(BPArtikelLieferanten_StdPreis.Value))
+        Next
+    End Sub
+
+    ' A text line among the article lines is renumbered with them, so no number occurs twice.
+    <Fact>
+    Public Sub BPSortVorgangPositionen_TextzeileWirdMitNummeriert()
+        NeuerClient()
+        BPArtikel_Initialisieren()
+        BPVorgangPosition_Initialisieren()
+        Anlegen(BPArtikel, "ArtNr", "A1", "Gewicht", "10")
+        Anlegen(BPArtikel, "ArtNr", "A2", "Gewicht", "5")
+        Anlegen(BPVorgangPosition, "BelegNr", "R1", "ZeilenNr", 1, "PosNr", 1, "ArtNr", "A1")
+        Anlegen(BPVorgangPosition, "BelegNr", "R1", "ZeilenNr", 2, "PosNr", 2, "ArtNr", "")
+        Anlegen(BPVorgangPosition, "BelegNr", "R1", "ZeilenNr", 3, "PosNr", 3, "ArtNr", "A2")
+        BPSortVorgangPositionen("R1", "Gewicht")
+        Dim Zeilen As New List(Of String)
+        BPVorgangPosition.First()
+        While Not BPVorgangPosition.Eof
+            Zeilen.Add(BPVorgangposition_ArtNr.Text & ":" & BPVorgangPosition.Fields("ZeilenNr").Text & "/" & BPVorgangPosition.Fields("PosNr").Text)
+            BPVorgangPosition.Next()
+        End While
+        Assert.Equal({":1/1", "A1:3/3", "A2:2/2"}, Zeilen.OrderBy(Function(z) z).ToArray())
     End Sub
 
 End Class

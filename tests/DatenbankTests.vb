@@ -102,7 +102,7 @@ Public Class DatenbankTests
     End Sub
 
     <Fact>
-    Public Sub FalschesKennwort_KeineVerbindung_MitMeldung()
+    Public Sub FalschesKennwort_KeineVerbindung_MitMeldung_DannVerbindet()
         Dim Verbindung As FbConnection = FB_Tabellen, Kennwort As String = Global.PrilaVel.My.MySettings.Default.FBKennwort
         Try
             Global.PrilaVel.My.MySettings.Default("FBKennwort") = "falsch"
@@ -111,21 +111,7 @@ Public Class DatenbankTests
             Assert.False(FBConnectToDatabase(FBcsb.ToString()))
             Assert.StartsWith("Beim Versuch, eine Verbindung zur programmeigenen Datenbank herzustellen", Meldung)
             Assert.Contains("FBConnectToDatabase: " & Meldung, File.ReadAllText(Logdatei))
-        Finally
-            Global.PrilaVel.My.MySettings.Default("FBKennwort") = Kennwort
-            FB_Database_Connectionstring()
-            FB_Tabellen = Verbindung
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub Verbindung_NachFehlversuch_ZweiterVersuchVerbindet()
-        Dim Verbindung As FbConnection = FB_Tabellen, Kennwort As String = Global.PrilaVel.My.MySettings.Default.FBKennwort
-        Try
-            Global.PrilaVel.My.MySettings.Default("FBKennwort") = "falsch"
-            FB_Tabellen = Nothing
-            FB_Database_Connectionstring()
-            Assert.False(FBConnectToDatabase(FBcsb.ToString()))
+            ' The failed attempt keeps no connection: with the right password the next one connects.
             Global.PrilaVel.My.MySettings.Default("FBKennwort") = Kennwort
             FB_Database_Connectionstring()
             Assert.True(FBConnectToDatabase(FBcsb.ToString()))

@@ -39,36 +39,23 @@ Public Class PureComponentsTests
         Return New BindingSource(Daten, Tabelle) With {.Position = 1}
     End Function
 
+    ' Controls from the designer have no Tag.
     <Fact>
-    Public Sub Laden_Multi_LiestTabelleUndZeileDesAufrufs()
-        Dim Name As New PureComponents.EntrySet.Controls.EditBox With {.Name = "txtNAME", .Tag = ""}
+    Public Sub Laden_Multi_LiestTabelleUndZeileDesAufrufs_ElementeOhneTag()
+        Dim Name As New PureComponents.EntrySet.Controls.EditBox With {.Name = "txtNAME"}
         F.Controls.Add(Name)
+        F.Controls.Add(New Label)
         Assert.True(Datenbindung_Herstellen_PureMULTI(F, Tabelle, 2))
         Assert.Equal("Zweiter", Name.Text)
     End Sub
 
-    ' Controls from the designer have no Tag.
     <Fact>
-    Public Sub Laden_Multi_ElementeOhneTag()
-        Dim Name As New PureComponents.EntrySet.Controls.EditBox With {.Name = "txtNAME"}
-        F.Controls.Add(Name)
-        F.Controls.Add(New Label)
-        Assert.True(Datenbindung_Herstellen_PureMULTI(F, Tabelle, 1))
-        Assert.Equal("Erster", Name.Text)
-    End Sub
-
-    <Fact>
-    Public Sub Speichern_Bindsource_AktuelleZeileDerTabelle()
-        F.Controls.Add(New PureComponents.EntrySet.Controls.EditBox With {.Name = "txtNAME", .Text = "Geändert"})
-        Assert.True(FBFormulardatenSavePure_Bindsource(F, Quelle()))
-        Assert.Equal({"Erster", "Geändert"}, {Wert("NAME", 1), Wert("NAME", 2)})
-    End Sub
-
-    <Fact>
-    Public Sub Speichern_Bindsource_RichEditBox()
+    Public Sub Speichern_Bindsource_AktuelleZeileDerTabelle_MitRichEditBox()
         Dim Notiz As New PureComponents.EntrySet.Controls.RichEditBox With {.Name = "txtNOTIZ", .Text = "Notiz"}
+        F.Controls.Add(New PureComponents.EntrySet.Controls.EditBox With {.Name = "txtNAME", .Text = "Geändert"})
         F.Controls.Add(Notiz)
         Assert.True(FBFormulardatenSavePure_Bindsource(F, Quelle()))
+        Assert.Equal({"Erster", "Geändert"}, {Wert("NAME", 1), Wert("NAME", 2)})
         Assert.Equal(Notiz.TextFormatted, Wert("NOTIZ", 2))
     End Sub
 
