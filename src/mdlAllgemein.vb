@@ -150,11 +150,9 @@ Module mdlVerschlüsselung
         inArray = System.Text.Encoding.ASCII.GetBytes(strString)
 
         outArray = md5.ComputeHash(inArray)
-        Dim intJ As Integer
-        intJ = 0
 
         Dim curPart As String
-        For intI As Integer = intJ To outArray.Length - 1
+        For intI As Integer = 0 To outArray.Length - 1
             curPart = Hex(outArray(intI))
 
             If Len(curPart) = 1 Then curPart = "0" & curPart
