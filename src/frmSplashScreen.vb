@@ -126,14 +126,14 @@ Public NotInheritable Class frmSplashScreen
         Protokoll.WriteEntry("büro+ Version Text: *" + Wert + "*", 999)
         Inst = Mid(BPMeldung, InStrRev(BPMeldung, "|") + 1)
         Protokoll.WriteEntry("büro+ Wert: *" + Inst + "*", 999)
-        Protokoll.WriteEntry("büro+ Mindestversion: *" + "6001" + "*", 999)
+        Protokoll.WriteEntry("büro+ Mindestversion: *" + BPMindestversion + "*", 999)
 
         ' Val reads leading digits only, so an empty or non-numeric Inst gives 0 and triggers the
         ' warning. For example, "6012" passes and "5990" warns.
-        If Val(Inst) < Val("6001") Then
+        If Val(Inst) < Val(BPMindestversion) Then
             Meldung = "ACHTUNG - Ihre Version vom " + Wert + " ist zu alt." + vbCrLf
             Meldung = Meldung + "Ihr Versionsstand: " + Inst + vbCrLf
-            Meldung = Meldung + "Mindestversionsstand: " + "6001" + vbCrLf
+            Meldung = Meldung + "Mindestversionsstand: " + BPMindestversion + vbCrLf
             Meldung = Meldung + "Wenn Sie das Programm fortsetzen, dann kann es zu Störungen kommen." + vbCrLf
             Meldung = Meldung + "Hinweis: " + BPProgrammversion + " muss OHNE Fehlermeldungen / Hinweismeldungen starten." + vbCrLf
             Meldung = Meldung + "kommt beispielsweise die Meldung 'Simple Mapi fehlt' ö.ä. muss erst dafür die Lösung gefunden werden." + vbCrLf
@@ -176,22 +176,20 @@ Public NotInheritable Class frmSplashScreen
         End If
 
         If FBCheckComputerName() = False Then Programm_beenden()
-        ' 1002001 is this build's version number. It appears again below and in
-        ' StartParameterCheck, and all copies must change together.
         Datenbankversion = CInt(FBGetProgrammParameter("PROGRAMMVERSION", FBProgramParameterType.INTEGER, "APPPARAMETER", Nothing))
 
         ' A missing or zero parameter is treated as the current version, so no warning is shown.
-        If Datenbankversion = 0 Then Datenbankversion = 1002001  'in den Systemparameter, bei 0 auf die normale Version schreiben
+        If Datenbankversion = 0 Then Datenbankversion = InterneProgrammVersionNummerLang  'in den Systemparameter, bei 0 auf die normale Version schreiben
 
-        If Datenbankversion > 1002001 Then        'wenn die Datenbank weiter ist, als Programm, dann Warnung
+        If Datenbankversion > InterneProgrammVersionNummerLang Then        'wenn die Datenbank weiter ist, als Programm, dann Warnung
             Meldung = "Laut Datenbank wurde diese Software zuletzt mit der Version: " + Datenbankversion.ToString + " gestartet." + vbCrLf
-            Meldung = Meldung + "Ihre Programmversion hier ist aber die veraltete Version: " + (1002001).ToString + vbCrLf
+            Meldung = Meldung + "Ihre Programmversion hier ist aber die veraltete Version: " + InterneProgrammVersionNummerLang.ToString + vbCrLf
             Meldung = Meldung + "Sie müssen auch die PrilaVel Version auf diesem Rechner aktualisieren - ansonsten kann es zu Fehlern kommen!" + vbCrLf
             Protokoll.WriteErrorEntry(Meldung)
             MessageBox.Show(Meldung)
         End If
 
-        FBSetProgrammParameter("PROGRAMMVERSION", FBProgramParameterType.INTEGER, 1002001, "APPPARAMETER", Nothing)    'aktuellen Programmversion updaten
+        FBSetProgrammParameter("PROGRAMMVERSION", FBProgramParameterType.INTEGER, InterneProgrammVersionNummerLang, "APPPARAMETER", Nothing)    'aktuellen Programmversion updaten
 
         ' Must run after the connection is open.
         Datenbank_auf_updates_pruefen()
@@ -331,7 +329,7 @@ Public NotInheritable Class frmSplashScreen
         Meldung = Meldung + Environment.CommandLine
         Protokoll.WriteEntry(Meldung, 999)
 
-        Protokoll.WriteEntry("Programmversion: " + GetProgrammversion(True) + " (" + (1002001).ToString + ")", 999)
+        Protokoll.WriteEntry("Programmversion: " + GetProgrammversion(True) + " (" + InterneProgrammVersionNummerLang.ToString + ")", 999)
 
     End Sub
 
