@@ -255,7 +255,7 @@ Public NotInheritable Class frmSplashScreen
     ''' </summary>
     Public Sub StartParameterCheck()
         Dim arg As String
-        Dim backupdbusing As Boolean = False
+        Dim hilfeAnzeigen As Boolean = False
 
         Dim argumentRegex = New System.Text.RegularExpressions.Regex("^/(?<name>\w+)(?:\:(?<value>.+)$|\:$|$)", System.Text.RegularExpressions.RegexOptions.Compiled)
 
@@ -284,7 +284,7 @@ Public NotInheritable Class frmSplashScreen
                 ' Unknown options are ignored.
                 Select Case argumentName.ToLower()
                     Case "?"
-                        backupdbusing = True
+                        hilfeAnzeigen = True
 
                     Case "noauto"
                         ProgrammStartParameter = "noauto"
@@ -296,7 +296,7 @@ Public NotInheritable Class frmSplashScreen
         Next
 
         ' "/?" shows the help and then ends the program.
-        If backupdbusing Then
+        If hilfeAnzeigen Then
             Meldung = "Folgende Parameter sind möglich:" + vbCrLf
             Meldung = Meldung + "/noAuto  deaktiviert alle Automatiken im Programm." + vbCrLf
             Meldung = Meldung + vbCrLf + "Der Aufruf des Programmes sieht dann beispielsweise so aus:" + vbCrLf
