@@ -16,11 +16,11 @@ Module MdlUnzip
             ' Only Save is guarded. Errors from AddFile reach the caller.
             Try
                 zip.Save(DestinationZipfile)
-            Catch excas As Exception
+            Catch ex As Exception
                 Protokoll.WriteErrorEntry("Beim Zippen der Datei: " & Sourcefile & vbNewLine &
                                           "in die Datei: " & vbNewLine &
                                           DestinationZipfile & vbNewLine &
-                                          " ist ein Fehler aufgetreten: " & excas.Message)
+                                          " ist ein Fehler aufgetreten: " & ex.Message)
                 WithErrors = True
             End Try
 
@@ -37,17 +37,17 @@ Module MdlUnzip
         ' Read is outside any Try, so a missing or unreadable archive throws to the caller.
         Using zip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(SourceZipFile)
 
-            For Each zip1 As ZipEntry In zip
+            For Each entry As ZipEntry In zip
 
                 ' Each entry is extracted separately, so one failure does not stop the rest.
                 ' Existing files are overwritten.
                 Try
-                    zip1.Extract(DestinationDirectory, ExtractExistingFileAction.OverwriteSilently)
-                Catch excast As Exception
+                    entry.Extract(DestinationDirectory, ExtractExistingFileAction.OverwriteSilently)
+                Catch ex As Exception
                     Protokoll.WriteErrorEntry("Beim Entpacken der Datei: " & SourceZipFile & vbNewLine &
                                               "in den Ordner: " & vbNewLine &
                                               DestinationDirectory & vbNewLine &
-                                              " ist ein Fehler aufgetreten: " & excast.Message)
+                                              " ist ein Fehler aufgetreten: " & ex.Message)
                     WithErrors = True
                 End Try
             Next

@@ -153,9 +153,9 @@ Module mdlSystemInfo
             objCol.Dispose()
             objsearcher.Dispose()
 
-        Catch excas As Exception
+        Catch ex As Exception
             ' On failure, the error text replaces any partial result.
-            Meldung = "Ein Fehler ist aufgetreten: " & excas.Message
+            Meldung = "Ein Fehler ist aufgetreten: " & ex.Message
         End Try
         If Right$(Meldung, 2) = vbNewLine Then Meldung = Left$(Meldung, Len(Meldung) - 2)
         GETOSVersion32or64bit = Meldung
