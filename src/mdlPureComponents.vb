@@ -105,7 +105,7 @@ Module mdlPureComponents
     'Von rückwärts, um auch irgendwelche Datumsfelder (die oftmals doppelt vorhanden sind) zu löschen
     For i = Arr_Ctl.Count - 1 To 0 Step -1
       STR_Eintrag = StringNotNothing(CType(Arr_Ctl(i), Control).Tag, "")
-      STRSpalte = CType(Arr_Ctl(i), Control).Name.ToString
+      STRSpalte = CType(Arr_Ctl(i), Control).Name
       If InStr(STR_Eintrag.ToLower, "indirekt") > 0 Then  'indirekt bedeutet, die Werte stehen nicht direkt in der Datenbank
         ' Removing at index i leaves the indices 0 to i-1, which are still to be visited,
         ' unchanged. This is why the loop runs backwards.
@@ -253,7 +253,7 @@ Module mdlPureComponents
   End Function
 
   ''' <summary>
-  ''' Same as FBFormulardatenSavePure_Tabname's sibling for a BindingSource, but the table and id
+  ''' Same as FBFormulardatenSavePure_Bindsource, but the table and id
   ''' come from the parameters. Columns are not qualified, and RichEditBox content is saved as its
   ''' formatted text.
   ''' </summary>
@@ -529,8 +529,7 @@ Module mdlPureComponents
                 ' other exception goes on to the outer Catch.
                 If TypeOf ex Is ArgumentOutOfRangeException Then
                   ' Minimum is a Decimal and is converted to Integer before it is assigned back.
-                  Dim minvalue As Integer = Convert.ToInt32(CType(ctl, NumericUpDown).Minimum)
-                  CType(ctl, NumericUpDown).Value = minvalue
+                  CType(ctl, NumericUpDown).Value = Convert.ToInt32(CType(ctl, NumericUpDown).Minimum)
                 Else
                   Throw
                 End If
