@@ -178,7 +178,7 @@ Module mdlCSVLumenworksImport
             ' Parameter la Variante 1
             If csvi.ImportVariante = CSVImportVariante.VARIANTE1 Then
                 ' 7 Parameter  ReadValue(StreamReader hasHeader As Boolean, delimiter As Char, quote As Char, escape As Char, comment As Char, trimmingOptions As ValueTrimmingOptions)
-7:              csv = New LumenWorks.Framework.IO.Csv.CachedCsvReader(New IO.StreamReader(csvi.Quelldateiname, csvi.Encodierung), csvi.HasHeader, csvi.TRENNER, csvi.Quote, Chr(92), Chr(35), LumenWorks.Framework.IO.Csv.ValueTrimmingOptions.All)
+                csv = New LumenWorks.Framework.IO.Csv.CachedCsvReader(New IO.StreamReader(csvi.Quelldateiname, csvi.Encodierung), csvi.HasHeader, csvi.TRENNER, csvi.Quote, Chr(92), Chr(35), LumenWorks.Framework.IO.Csv.ValueTrimmingOptions.All)
             Else
                 csv = New LumenWorks.Framework.IO.Csv.CachedCsvReader(New IO.StreamReader(csvi.Quelldateiname, csvi.Encodierung), csvi.HasHeader, csvi.TRENNER)
             End If
@@ -345,11 +345,10 @@ Module mdlCSVLumenworksImport
 
 
                 ' http://msdn.microsoft.com/en-us/library/system.data.oledb.oledbschemaguid.tables.aspx
-                Dim objConnAccess As OleDbConnection = ConnectionMDB
                 Dim tablename As String = ""
 
                 Try
-                    Dim tableDescription As DataTable = objConnAccess.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
+                    Dim tableDescription As DataTable = ConnectionMDB.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
                     ' Each pass overwrites tablename, so only the last user table in the schema
                     ' list is imported. The "TABLE" restriction leaves out system tables and
                     ' views.
@@ -451,9 +450,8 @@ Module mdlCSVLumenworksImport
                 ' For reading the Schema of Table from Excel Workbook........(2)
 
                 ' http://msdn.microsoft.com/en-us/library/system.data.oledb.oledbschemaguid.tables.aspx
-                Dim objConnAccess As OleDbConnection = objConnection
                 Try
-                    Dim tableDescription As DataTable = objConnAccess.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
+                    Dim tableDescription As DataTable = objConnection.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
                     ' Runs backwards and each match overwrites arbeitsblatt, so the match with the
                     ' lowest index in the schema table is the one imported. Only one sheet is ever
                     ' read.
