@@ -12,9 +12,8 @@ Partial Module mdlBPNext
         '' es gibt die Möglichkeit einen Suchbegriff aus einem Text zu bilden
         '' Groß- und Kleinschreibung dürfte nicht die Eindeutigkeit verlieren
 
-        Dim erg As String
         Dim intPrmTemp As Byte
-        Dim objObjekt2 As Array
+        Dim PrmWerte As Array
         Dim ValidC As String = BPAdressen_Suchbeg.FieldInfo.ValidChars
         Dim HString As String
         Dim i As Integer
@@ -35,10 +34,10 @@ Partial Module mdlBPNext
             BPMandant.First()
             ' Prm is always read from the first record of Mandant_AdrP.
             BPMandant_AdrP.First()
-            objObjekt2 = BPMandant_AdrP.Fields.Item("Prm").Value
+            PrmWerte = BPMandant_AdrP.Fields.Item("Prm").Value
             ' Only the element at index 1 of the Prm array is read, and its bits select how the
             ' search key is built.
-            intPrmTemp = CByte(objObjekt2.GetValue(1))
+            intPrmTemp = CByte(PrmWerte.GetValue(1))
             If (intPrmTemp And 4) = 4 Then '' Parameter 4 ist gesetzt
                 ''wenn ja, nimm Firma-Kurz
                 If StringNOTDBNull(BPSuchbegriffVorgabe.Company, "") <> "" Then
@@ -61,9 +60,7 @@ Partial Module mdlBPNext
                 ' The city is appended after the cut, so it counts toward the 25-character limit.
                 If (intPrmTemp And 16) = 16 Then '' Parameter 16 ist gesetzt
                     ''wenn ja, Ort anhängen
-                    Dim tmpOrt As String
-                    tmpOrt = StripHTML(BPSuchbegriffVorgabe.City)
-                    HString = HString & ", " & tmpOrt
+                    HString = HString & ", " & StripHTML(BPSuchbegriffVorgabe.City)
                 End If
 
             Else
@@ -90,9 +87,7 @@ Partial Module mdlBPNext
         HString = Replacestr(HString, "-", "")    '' doppelte "-" löschen
 
         ' This returns at most 25 characters, and shorter keys are unchanged.
-        erg = Left(HString, 25)
-
-        Return (erg)
+        Return Left(HString, 25)
 
     End Function
 
