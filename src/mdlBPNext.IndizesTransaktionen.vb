@@ -387,7 +387,6 @@ Partial Module mdlBPNext
     Public Function BPGetIndexSelName(ByVal Tabelle As BPTabellenname_Auswahl, ByVal Indexname As String) As String
         Dim BpAutoDataSetInfos As BpNT.AutoDataSetInfo
         Dim BpIndex As BpNT.AutoIndexInfo
-        Dim Selectionsfeldname As String = ""
         Dim Indexkeyname As String = ""
 
         ' The prefix keeps equal captions of different tables apart in the shared cache.
@@ -458,7 +457,7 @@ Partial Module mdlBPNext
 
         ' Reached when no caption matches. "" is not cached, so every miss queries BPapp again.
         ' Callers get one of three results: a name, "" for not found, or "FEHLER" on error.
-        Return Selectionsfeldname
+        Return ""
 
     End Function
 
