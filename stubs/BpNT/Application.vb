@@ -40,9 +40,9 @@ Namespace BpNT
                 Tab(TabName).AddField(a.Name.LocalName)
             Next
             For Each c In e.Elements()
-                Dim Sub1 = TabName & "." & c.Name.LocalName
-                If Not r.ContainsKey("@" & Sub1) Then r("@" & Sub1) = New List(Of Dictionary(Of String, Object))
-                Load(c, r("@" & Sub1), Sub1)
+                Dim Untertabelle = TabName & "." & c.Name.LocalName
+                If Not r.ContainsKey("@" & Untertabelle) Then r("@" & Untertabelle) = New List(Of Dictionary(Of String, Object))
+                Load(c, r("@" & Untertabelle), Untertabelle)
             Next
             Rows.Add(r)
         End Sub
