@@ -71,7 +71,6 @@ Module mdlBPKonstVorgang_Vibl
     ''' </summary>
     Public Function BPVorgang2_VIBL_prüfen(BPBelegnummer As String, InfoblattKubez As String, InfoBlattWert As String) As Boolean
 
-        Dim InfoBlattBez As String = ""
         Dim InfoblattWertAktuell As String = ""
 
         InfoblattKubez = InfoblattKubez.Trim
@@ -132,13 +131,12 @@ Module mdlBPKonstVorgang_Vibl
     Public Function BPVorgang2_VIBL_anlegen(BPBelegnummer As String, InfoblattKubez As String, InfoBlattWert As String) As Boolean
         ' Legt einen neuen Eintrag bei den Vorgang2-Infiblattbez ein, wenn er nicht existiert
 
-        Dim InfoBlattBez As String = ""
         Dim InfoblattWertAktuell As String = ""
 
-        Dim NeueInfoblattbezeichnung As Boolean = False
+        Dim InfoblattbezeichnungVorhanden As Boolean = False
 
         InfoblattKubez = InfoblattKubez.Trim
-        NeueInfoblattbezeichnung = False
+        InfoblattbezeichnungVorhanden = False
 
         '   Den namesakten Vorgang suchen
 
@@ -164,8 +162,7 @@ Module mdlBPKonstVorgang_Vibl
 
         BPVorgang2_VIBL.Fields("Kubez").AsString = InfoblattKubez
         If BPVorgang2_VIBL.GotoKey Then
-            ' True here means the entry exists and is edited below rather than appended.
-            NeueInfoblattbezeichnung = True
+            InfoblattbezeichnungVorhanden = True
             InfoblattWertAktuell = StringNOTDBNull(BPVorgang2_VIBL.Fields("Text").Text, "").Trim
 
             ' Nun evtl. Ein Feld updaten oder einfügen.
@@ -180,7 +177,7 @@ Module mdlBPKonstVorgang_Vibl
         BPVorgang2.Edit()
 
 
-        If NeueInfoblattbezeichnung Then
+        If InfoblattbezeichnungVorhanden Then
             BPVorgang2_VIBL.Edit()
             BPVorgang2_VIBL.Fields("Text").Text = InfoBlattWert
             BPVorgang2_VIBL.Post()
