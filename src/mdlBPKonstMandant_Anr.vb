@@ -51,7 +51,6 @@ Module mdlBPKonstMandant_Anr
 
 		BPMandant.First()
 		BPMandant_Anr.First()
-		Dim akBez As String = ""
 		Do Until BPMandant_Anr.Eof
 			If BooleanNotDBnull(BPMandant_Anr.Fields.Item("StdKz").Value, False) Then
 				Std_AnrSB = StringNOTDBNull(BPMandant_Anr.Fields.Item("AnrSb").Text, "")
