@@ -165,7 +165,7 @@ Module mdlBPKonstVorgang
   End Function
 
   Sub BPSelFeldVorgangLaden()
-    Dim Counter As Integer
+    Dim SelNr As Integer
     ' Cleared first so that calling this again does not keep entries from an earlier load.
     BPSelFeldVorgang.Clear()
     For Each Feld As AutoField In CType(BPVorgang, IAutoDataSet14).Fields
@@ -174,14 +174,14 @@ Module mdlBPKonstVorgang
           ' Fields whose type reads as this access-denied text are left out of the list.
           If Not Feld.FieldType.ToLower = "(zugriff verwährt!)" Then
             ' Example: "Sel12" gives 12, and a name without digits after "Sel" gives 0.
-            Counter = Val(Mid(Feld.Name, 4))
+            SelNr = Val(Mid(Feld.Name, 4))
             BPSelFeld.Fieldinfo = Feld.Info
             BPSelFeld.SelNumber = Mid(Feld.Name, 4)
             BPSelFeld.Fieldtype = Feld.FieldType
             Try
               ' Add throws for a number already in the list. The error is ignored, so the first
               ' field with that number stays.
-              BPSelFeldVorgang.Add(Counter, BPSelFeld)
+              BPSelFeldVorgang.Add(SelNr, BPSelFeld)
             Catch ex As Exception
 
             End Try

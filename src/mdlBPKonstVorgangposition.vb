@@ -69,25 +69,25 @@ Module mdlBPKonstVorgangposition
     End Function
 
     Public Sub BPSelFeldVorgangPositionLaden()
-        Dim saObjects As AutoField
+        Dim Feld As AutoField
         Dim iSelNr As Integer
 
         ' Cleared first so that no entries from an earlier load remain.
         BPSelFeldVorgangPosition.Clear()
 
-        For Each saObjects In BPVorgangPosition.Fields
+        For Each Feld In BPVorgangPosition.Fields
 
             Try
 
-                If saObjects.Name.ToUpper.StartsWith("SEL") = True Then ' SEL-Feld gefunden
+                If Feld.Name.ToUpper.StartsWith("SEL") = True Then ' SEL-Feld gefunden
                     ' Fields reporting this type cannot be read and are left out of the list.
-                    If saObjects.FieldType.ToLower = "(zugriff verwährt!)" Then Continue For
+                    If Feld.FieldType.ToLower = "(zugriff verwährt!)" Then Continue For
 
                     ' For example, "SEL12" gives 12. A bare "SEL" gives Val("") = 0.
-                    iSelNr = Val(Mid(saObjects.Name, 4)) ' extrahiert die Nr aus dem Feldnamen
-                    BPSelFeld.Fieldinfo = saObjects.Info
-                    BPSelFeld.SelNumber = Mid(saObjects.Name, 4)
-                    BPSelFeld.Fieldtype = saObjects.FieldType
+                    iSelNr = Val(Mid(Feld.Name, 4)) ' extrahiert die Nr aus dem Feldnamen
+                    BPSelFeld.Fieldinfo = Feld.Info
+                    BPSelFeld.SelNumber = Mid(Feld.Name, 4)
+                    BPSelFeld.Fieldtype = Feld.FieldType
 
                     ' SortedList.Add throws on a duplicate key, so for a repeated number the first
                     ' field found is kept.
