@@ -243,14 +243,13 @@ Module mdlBPKonstMandant_RDG
         ' until the last digit is allowed. Example: 1238 with only 5 allowed -> +2 to 1240, then
         ' +5 to 1245. It never lowers the value, even when rounding down. With no digit allowed,
         ' both loops add 10 in all and the final -10 returns the input unchanged.
-        Dim Ergebnis_Sicherung As String
-        Dim Ziffer_negativ As Boolean
+        Dim Ziffer_gefunden As Boolean
         Dim Loopz As Integer
         ' Only indexes 0 to 9 are filled and read; index 10 stays False.
         Dim Ziffer_erlaubt_status(10) As Boolean
         Dim Ergebnis_Stelle As Integer
 
-        Ziffer_negativ = False
+        Ziffer_gefunden = False
         Loopz = 0
         Ziffer_erlaubt_status(0) = BPMandantRDG(Rundungsgruppe).Ziffer_erlaubt0
         Ziffer_erlaubt_status(1) = BPMandantRDG(Rundungsgruppe).Ziffer_erlaubt1
@@ -266,32 +265,31 @@ Module mdlBPKonstMandant_RDG
 
         ' Str formats without culture and with a leading space, so for a whole number the last
         ' character is its final digit.
-        Ergebnis_Sicherung = Str(Ergebnis)
-        Ergebnis_Stelle = CInt(Right(Ergebnis_Sicherung, 1))
+        Ergebnis_Stelle = CInt(Right(Str(Ergebnis), 1))
         Loopz = Ergebnis_Stelle
         While Loopz <= 9
             If Ziffer_erlaubt_status(Loopz) = False Then
                 Ergebnis = Ergebnis + 1
             Else
-                Ziffer_negativ = True
+                Ziffer_gefunden = True
                 Exit While
             End If
             Loopz = Loopz + 1
         End While
 
-        If Ziffer_negativ = False Then
+        If Ziffer_gefunden = False Then
             Loopz = 0
             While Loopz <= Ergebnis_Stelle - 1
                 If Ziffer_erlaubt_status(Loopz) = False Then
                     Ergebnis = Ergebnis + 1
                 Else
-                    Ziffer_negativ = True
+                    Ziffer_gefunden = True
                     Exit While
                 End If
                 Loopz = Loopz + 1
             End While
         End If
-        If Ziffer_negativ = False Then
+        If Ziffer_gefunden = False Then
             Ergebnis = Ergebnis - 10
         End If
         BPRunden_Ziffernprüfen = Ergebnis
