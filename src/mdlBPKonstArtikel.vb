@@ -3,7 +3,7 @@ Imports BpNT
 ''' Shared dataset for the Artikel table and its field handles. The handle stays Nothing until
 ''' BPKonstArtikel_init has run.
 ''' </summary>
-Module mdlbpkonstArtikel
+Module mdlBPKonstArtikel
     Public BPArtikel As AutoDataSet  ' Artikel
     Public BPARTIKEL_ARTNR As AutoField = Nothing
 

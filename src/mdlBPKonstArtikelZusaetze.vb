@@ -6,13 +6,13 @@ Imports BpNT.MBSInterfaces
 Module mdlBPKonstArtikelZusaetze
     Public BPArtikelZusaetze As BpNT.AutoDataSet
 
-   Public BPArtikelZusaetze_ZArtNr As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_ArtNr As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_Mge As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_Einh As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_GRPBEZ As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_Pos As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_VgbEinfKz As BpNT.AutoField = Nothing '1 = KreisVersand-Standard ist im Standard-VK-Paket der Hauptposition enthalten
+    Public BPArtikelZusaetze_ZArtNr As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_ArtNr As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_Mge As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_Einh As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_GRPBEZ As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_Pos As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_VgbEinfKz As BpNT.AutoField = Nothing '1 = KreisVersand-Standard ist im Standard-VK-Paket der Hauptposition enthalten
     '0 = Kreisversand-Standard ist nicht im Standard-VK-Paket der Hauptposition enthalten
     Public BPArtikelZusaetze_FaktAbfKz As BpNT.AutoField = Nothing '1 = Faktor wird bei Abfrage berücksichtigt.
     '0 = Faktor wird nicht bei Abfragen berücksichtigt

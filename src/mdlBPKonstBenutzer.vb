@@ -1,6 +1,6 @@
 Imports BpNT.MBSInterfaces
 
-Module mdlbpkonstBenutzer
+Module mdlBPKonstBenutzer
     Public BPBenutzer As BpNT.AutoDataSet
 
     Public bpBenutzer_AnmNa As BpNT.AutoField = Nothing

@@ -1,6 +1,6 @@
-Module mdlbpkonstBestelleingang
+Module mdlBPKonstBestelleingang
 
-Public BPBestelleingang As BpNT.AutoDataSet
+    Public BPBestelleingang As BpNT.AutoDataSet
 
     Public BPBestelleingang_ArtNr As BpNT.AutoField = Nothing
 

@@ -1,4 +1,4 @@
-Module mdlBPKonstKkostenstellen
+Module mdlBPKonstKostenstellen
   Public BPKostenstellen As BpNT.AutoDataSet
   Public BPKostenstellen_KstNr As BpNT.AutoField = Nothing
   Public BPKostenstellen_Bez As BpNT.AutoField = Nothing
