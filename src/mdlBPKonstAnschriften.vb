@@ -81,7 +81,7 @@ Module mdlBPKonstAnschriften
                 End If
 
             Catch ex As System.Exception
-                Meldung = "Fehler beim Versuch die Tabelle Anschriften zu initialisieren." & Chr(13) & Chr(10) & ex.Message
+                Meldung = "Fehler beim Versuch die Tabelle Anschriften zu initialisieren." & vbCrLf & ex.Message
                 Protokoll.WriteEntry("BPAnschriften_Initialisieren: " & Meldung, 999)
                 MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)
 
@@ -126,18 +126,18 @@ Module mdlBPKonstAnschriften
         Catch ex As Exception
             ' Der erste Versuch hat nicht funktioniert, ggf noch einmal versuchen
             Call BPAnschriften.Cancel()
-            Meldung = "(1) Es gab einen Fehler beim Versuch einen Datensatz an die Tabelle Anschriften zu hängen." & Chr(13) & Chr(10) & ex.Message
+            Meldung = "(1) Es gab einen Fehler beim Versuch einen Datensatz an die Tabelle Anschriften zu hängen." & vbCrLf & ex.Message
             System.Threading.Thread.Sleep(5000)
 
             Try
                 BPAnschriften.Append()
             Catch ex2 As Exception
                 Call BPAnschriften.Cancel()
-                Meldung = Meldung & Chr(13) & Chr(10)
-                Meldung = Meldung & "(2) Es gab auch beim zweiten Versuch einen Fehler einen Datensatz an die Tabelle Anschriften zu hängen." & Chr(13) & Chr(10) & ex2.Message
+                Meldung = Meldung & vbCrLf
+                Meldung = Meldung & "(2) Es gab auch beim zweiten Versuch einen Fehler einen Datensatz an die Tabelle Anschriften zu hängen." & vbCrLf & ex2.Message
                 ' The calling procedure goes in front so the log shows where the failed append
                 ' came from.
-                Meldung = mdlAllgemein.GetCallingProcedure & Chr(13) & Chr(10) & Meldung
+                Meldung = mdlAllgemein.GetCallingProcedure & vbCrLf & Meldung
                 Protokoll.WriteErrorEntry("BPAnschriften_Append: " & Meldung)
 
                 Return Meldung
@@ -162,7 +162,7 @@ Module mdlBPKonstAnschriften
                 Antwort = ""
             Catch ex As System.Exception
                 Call BPAnschriften.Cancel()
-                Meldung = "(" & ErsterVersuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften zu editieren." & Chr(13) & Chr(10) & ex.Message
+                Meldung = "(" & ErsterVersuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften zu editieren." & vbCrLf & ex.Message
                 Protokoll.WriteErrorEntry("BPAnschriften_Edit: " & Meldung)
 
                 If ErsterVersuch = 1000 Then

@@ -73,7 +73,7 @@ Module mdlBPKonstAnschriften2
             Try
                 BPAnschriften2 = BPapp.DataSetInfos("Anschriften").CreateDataSet()
             Catch ex As System.Exception
-                Meldung = "Fehler beim Versuch die Tabelle Anschriften (2) zu initialisieren." & Chr(13) & Chr(10) & ex.Message
+                Meldung = "Fehler beim Versuch die Tabelle Anschriften (2) zu initialisieren." & vbCrLf & ex.Message
                 Protokoll.WriteEntry("BPAnschriften2_Initialisieren: " & Meldung, 999)
                 MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)
 
@@ -163,7 +163,7 @@ Module mdlBPKonstAnschriften2
                 Antwort = ""
             Catch ex As System.Exception
                 Call BPAnschriften2.Cancel()
-                Meldung = "(" & ErsterVersuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften2 zu editieren." & Chr(13) & Chr(10) & ex.Message
+                Meldung = "(" & ErsterVersuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften2 zu editieren." & vbCrLf & ex.Message
                 Protokoll.WriteErrorEntry("BPAnschriften2_Edit: " & Meldung)
 
                 If ErsterVersuch = 1000 Then

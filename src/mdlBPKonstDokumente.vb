@@ -40,7 +40,7 @@ Module mdlBPKonstDokumente
       Try
         BPDokumente = BPapp.DataSetInfos.Item("Dokumente").CreateDataSet
       Catch ex As Exception
-        Meldung = "Fehler beim Versuch die Tabelle Dokumente zu initialisieren." & Chr(13) & Chr(10)
+        Meldung = "Fehler beim Versuch die Tabelle Dokumente zu initialisieren." & vbCrLf
         Meldung = Meldung & ex.Message
         Protokoll.WriteEntry("BPDokumente_Initialisieren: " & Meldung, 999)
         MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)

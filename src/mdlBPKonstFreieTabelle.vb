@@ -41,7 +41,7 @@ Module mdlBPKonstFreieTabelle
         Meldung = ""
       Catch ex As Exception
         BPFreieTabelle(Tabelle).Cancel()
-        mdlAllgemein.Meldung = "(" & I.ToString & ") Es gab einen Fehler beim Versuch einen Datensatz der Tabelle FreieTabelle" & Format(Tabelle, "000") & " zu editieren." & Chr(13) & Chr(10)
+        mdlAllgemein.Meldung = "(" & I.ToString & ") Es gab einen Fehler beim Versuch einen Datensatz der Tabelle FreieTabelle" & Format(Tabelle, "000") & " zu editieren." & vbCrLf
         mdlAllgemein.Meldung = mdlAllgemein.Meldung & ex.Message
         Protokoll.WriteErrorEntry("BPFreieTabelle_Edit: " & mdlAllgemein.Meldung)
         If I = 1000 Then

@@ -17,7 +17,7 @@ Module mdlBPKonstGlobalData
       Try
         BPGlobaldata = BPapp.DataSetInfos.Item("Globaldata").CreateDataSet
       Catch ex As Exception
-        Meldung = "Fehler beim Versuch die Tabelle Globaldata zu initialisieren." & Chr(13) & Chr(10)
+        Meldung = "Fehler beim Versuch die Tabelle Globaldata zu initialisieren." & vbCrLf
         Meldung = Meldung & ex.Message
         Protokoll.WriteEntry("BPGlobalData_Initialisieren: " & Meldung, 999)
         MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)

@@ -22,7 +22,7 @@ Module mdlBPKonstGlobalData_Lae
       Try
         BPGlobalData_Lae = BPGlobaldata.NestedDataSets("Lae")
       Catch ex As Exception
-        Meldung = "Fehler beim Versuch die Tabelle Lae zu initialisieren." & Chr(13) & Chr(10)
+        Meldung = "Fehler beim Versuch die Tabelle Lae zu initialisieren." & vbCrLf
         Meldung = Meldung & ex.Message
         Protokoll.WriteEntry("BPGlobalData_Lae_Initialisieren: " & Meldung, 999)
         MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)

@@ -32,7 +32,7 @@ Module mdlBPKonstHistory
       Try
         BPHistory = BPapp.DataSetInfos.Item("History").CreateDataSet
       Catch ex As Exception
-        Meldung = "Fehler beim Versuch die Tabelle History zu initialisieren." & Chr(13) & Chr(10)
+        Meldung = "Fehler beim Versuch die Tabelle History zu initialisieren." & vbCrLf
         Meldung = Meldung & ex.Message
         Protokoll.WriteEntry("BPHistory_initialisieren: " & Meldung, 999)
         MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)

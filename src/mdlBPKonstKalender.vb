@@ -20,7 +20,7 @@ Module mdlBPKonstKalender
       Try
         BPKalender = BPapp.DataSetInfos.Item("Kalender").CreateDataSet
       Catch ex As Exception
-        Meldung = "Fehler beim Versuch die Tabelle Kalender zu initialisieren." & Chr(13) & Chr(10)
+        Meldung = "Fehler beim Versuch die Tabelle Kalender zu initialisieren." & vbCrLf
         Meldung = Meldung & ex.Message
         Protokoll.WriteEntry("BPKalender_Initialisieren: " & Meldung, 999)
         MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)

@@ -14,7 +14,7 @@ Module mdlBPKonstKontakteArchiv
       Try
         BPKontakteArchiv = BPapp.DataSetInfos.Item("KontakteArchiv").CreateDataSet
       Catch ex As Exception
-        Meldung = "Fehler beim Versuch die Tabelle KontakteArchiv zu initialisieren." & Chr(13) & Chr(10)
+        Meldung = "Fehler beim Versuch die Tabelle KontakteArchiv zu initialisieren." & vbCrLf
         Meldung = Meldung & ex.Message
         Protokoll.WriteEntry("BPKontakteArchiv_Initialisieren: " & Meldung, 999)
         MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)

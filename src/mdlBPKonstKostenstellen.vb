@@ -19,7 +19,7 @@ Module mdlBPKonstKostenstellen
       Try
         BPKostenstellen = BPapp.DataSetInfos.Item("Kostenstellen").CreateDataSet
       Catch ex As Exception
-        Meldung = "Fehler beim Versuch die Tabelle Kostenstellen zu initialisieren." & Chr(13) & Chr(10)
+        Meldung = "Fehler beim Versuch die Tabelle Kostenstellen zu initialisieren." & vbCrLf
         Meldung = Meldung & ex.Message
         Protokoll.WriteEntry("BPKostenstellen_Initialisieren: " & Meldung, 999)
         MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)
