@@ -153,19 +153,19 @@ Module mdlBPKonstAnschriften
     ''' ≈ 83 minutes of blocking.
     ''' </summary>
     Public Function BPAnschriften_Edit() As String
-        Dim ErsterVersuch As Integer = 0
+        Dim Versuch As Integer = 0
         Dim Antwort As String = ""
 
-        For ErsterVersuch = 0 To 1000
+        For Versuch = 0 To 1000
             Try
                 BPAnschriften.Edit()
                 Antwort = ""
             Catch ex As System.Exception
                 Call BPAnschriften.Cancel()
-                Meldung = "(" & ErsterVersuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften zu editieren." & vbCrLf & ex.Message
+                Meldung = "(" & Versuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften zu editieren." & vbCrLf & ex.Message
                 Protokoll.WriteErrorEntry("BPAnschriften_Edit: " & Meldung)
 
-                If ErsterVersuch = 1000 Then
+                If Versuch = 1000 Then
                     Antwort = Meldung
                     Exit For
                 Else
@@ -188,22 +188,22 @@ Module mdlBPKonstAnschriften
     ''' verwährt!)" are skipped.
     ''' </summary>
     Public Sub BPSelFeldAnschriftenLaden()
-        Dim AutoField As BpNT.AutoField
+        Dim Feld As BpNT.AutoField
         Dim ex As Exception
         Dim FeldNummer As Integer = 0
 
         BPSelFeldAnschriften.Clear()
 
-        For Each AutoField In BPAnschriften.Fields
+        For Each Feld In BPAnschriften.Fields
             Try
-                If AutoField.Name.ToUpper.StartsWith("SEL") Then
-                    If AutoField.FieldType.ToLower <> "(zugriff verwährt!)" Then
+                If Feld.Name.ToUpper.StartsWith("SEL") Then
+                    If Feld.FieldType.ToLower <> "(zugriff verwährt!)" Then
                         ' Val gives 0 for a suffix with no leading digits, so such fields all
                         ' compete for key 0.
-                        FeldNummer = Val(Mid(AutoField.Name, 4))
-                        BPSelFeld.Fieldinfo = AutoField.Info
-                        BPSelFeld.SelNumber = Mid(AutoField.Name, 4)
-                        BPSelFeld.Fieldtype = AutoField.FieldType
+                        FeldNummer = Val(Mid(Feld.Name, 4))
+                        BPSelFeld.Fieldinfo = Feld.Info
+                        BPSelFeld.SelNumber = Mid(Feld.Name, 4)
+                        BPSelFeld.Fieldtype = Feld.FieldType
                         Try
                             ' SortedList rejects a duplicate key. The first field with a given
                             ' number stays and later ones are dropped.

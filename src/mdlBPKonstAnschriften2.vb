@@ -154,19 +154,19 @@ Module mdlBPKonstAnschriften2
     ''' apart, and logs each failure. The worst case is about 83 minutes.
     ''' </summary>
     Public Function BPAnschriften2_Edit() As String
-        Dim ErsterVersuch As Integer = 0
+        Dim Versuch As Integer = 0
         Dim Antwort As String = ""
 
-        For ErsterVersuch = 0 To 1000
+        For Versuch = 0 To 1000
             Try
                 BPAnschriften2.Edit()
                 Antwort = ""
             Catch ex As System.Exception
                 Call BPAnschriften2.Cancel()
-                Meldung = "(" & ErsterVersuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften2 zu editieren." & vbCrLf & ex.Message
+                Meldung = "(" & Versuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften2 zu editieren." & vbCrLf & ex.Message
                 Protokoll.WriteErrorEntry("BPAnschriften2_Edit: " & Meldung)
 
-                If ErsterVersuch = 1000 Then
+                If Versuch = 1000 Then
                     Antwort = Meldung
                     Exit For
                 Else

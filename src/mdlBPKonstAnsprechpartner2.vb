@@ -120,7 +120,7 @@ Module mdlBPKonstAnsprechpartner2
     ''' </summary>
     Public Function BPGetNewAspNr(ByVal BPadrnr As String, ByVal BPAnsNr As Integer) As Integer
 
-        Dim BPAutoOrderPosNew As Integer = -1
+        Dim AspNr As Integer = -1
 
         BPAnsprechpartner2.First()
         BPAnsprechpartner2.Indices.Item("AdrNrAnsNrAspNr").Select()
@@ -135,16 +135,16 @@ Module mdlBPKonstAnsprechpartner2
             And Not BPAnsprechpartner2.Eof
             'Suchen
             'Erst mal gucken, ob Inhalte vorhanden ist, wenn ja, dann entsprechend verwenden
-            If IntegerNotDBNull(BPAnsprechpartner2.Fields("AspNr").Value, 0) > BPAutoOrderPosNew Then
-                BPAutoOrderPosNew = IntegerNotDBNull(BPAnsprechpartner2.Fields("AspNr").Value, 0)
+            If IntegerNotDBNull(BPAnsprechpartner2.Fields("AspNr").Value, 0) > AspNr Then
+                AspNr = IntegerNotDBNull(BPAnsprechpartner2.Fields("AspNr").Value, 0)
 
             End If
             BPAnsprechpartner2.Next()
 
         End While
-        BPAutoOrderPosNew = BPAutoOrderPosNew + 1
+        AspNr = AspNr + 1
 
-        BPGetNewAspNr = BPAutoOrderPosNew
+        BPGetNewAspNr = AspNr
 
 
     End Function

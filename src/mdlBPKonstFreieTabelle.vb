@@ -34,18 +34,18 @@ Module mdlBPKonstFreieTabelle
   ''' </summary>
   Public Function BPFreieTabelle_Edit(ByVal Tabelle As Integer) As String
     Dim I As Integer = 0
-    Dim Meldung As String = ""
+    Dim Ergebnis As String = ""
     For I = 0 To 1000
       Try
         BPFreieTabelle(Tabelle).Edit()
-        Meldung = ""
+        Ergebnis = ""
       Catch ex As Exception
         BPFreieTabelle(Tabelle).Cancel()
-        mdlAllgemein.Meldung = "(" & I.ToString & ") Es gab einen Fehler beim Versuch einen Datensatz der Tabelle FreieTabelle" & Format(Tabelle, "000") & " zu editieren." & vbCrLf
-        mdlAllgemein.Meldung = mdlAllgemein.Meldung & ex.Message
-        Protokoll.WriteErrorEntry("BPFreieTabelle_Edit: " & mdlAllgemein.Meldung)
+        Meldung = "(" & I.ToString & ") Es gab einen Fehler beim Versuch einen Datensatz der Tabelle FreieTabelle" & Format(Tabelle, "000") & " zu editieren." & vbCrLf
+        Meldung = Meldung & ex.Message
+        Protokoll.WriteErrorEntry("BPFreieTabelle_Edit: " & Meldung)
         If I = 1000 Then
-          Meldung = mdlAllgemein.Meldung
+          Ergebnis = Meldung
           Exit For
         End If
         ' Waits 5 s after each failed try except the last, up to about 83 minutes in total.
@@ -54,7 +54,7 @@ Module mdlBPKonstFreieTabelle
       End Try
       Exit For
     Next
-    Return Meldung
+    Return Ergebnis
   End Function
 
 End Module
