@@ -1,4 +1,3 @@
-Imports pe = PureComponents.EntrySet
 Imports bp = BpNT
 
 

@@ -215,8 +215,6 @@ Module mdlBPKonstAnschriften
                     End If
                 End If
             Catch ex2 As Exception
-                Dim Fehler As Exception
-                Fehler = ex2
             End Try
         Next
     End Sub

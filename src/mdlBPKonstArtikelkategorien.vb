@@ -30,7 +30,6 @@ Module mdlBPKonstArtikelkategorien
     ''' </summary>
     Function BPArtikelkategorien_GetAnzahl_bei_Artikel() As Integer
         Dim i As Integer = 0
-        Dim anz As Integer
         Dim s As String = ""
 
         i = 1
@@ -45,8 +44,7 @@ Module mdlBPKonstArtikelkategorien
             i += 1
             If i > 300 Then Exit Do
         Loop
-        anz = i - 1
-        Return anz
+        Return i - 1
     End Function
 
     ''' <summary>

@@ -171,11 +171,8 @@ Module mdlBPKonstArtikellieferanten
     ''' </summary>
     Function BPAnzahl_EKPreise() As Integer
 
-        Dim meldung As String = ""
-        Dim Zaehler As Integer = 0
         Dim Anzahl_Einkaufspreise As Integer
 
-        Zaehler = 0
         ' Sets the global to 1 before the read. The caller at the first dataset creation then
         ' overwrites it with the return value.
         BPAnzahl_freigeschalteter_Einkaufspreise = 1

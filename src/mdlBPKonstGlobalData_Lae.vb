@@ -44,7 +44,7 @@ Module mdlBPKonstGlobalData_Lae
     If countryiso = "" _
     Or countryiso.Length > 3 Then
       If countryiso.Length > 3 Then
-        Protokoll.WriteEntryProcedure(countryiso.ToString & " ist kein gültiges LänderIsoKürzel.", 999)
+        Protokoll.WriteEntryProcedure(countryiso & " ist kein gültiges LänderIsoKürzel.", 999)
       End If
       CountryID = DefaultCountryID
     Else
