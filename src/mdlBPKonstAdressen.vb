@@ -50,7 +50,7 @@ Module mdlBPKonstAdressen
     Public BPAdressen_AucWebKz As bp.AutoField = Nothing
     Public BPAdressen_WShopID As bp.AutoField = Nothing
 
-    Public Sub BPKonstADressen_init()
+    Public Sub BPKonstAdressen_init()
         ' A field the table does not offer raises an error that is skipped here. Its handle
         ' stays Nothing while the remaining handles are still assigned, so callers cannot
         ' assume every handle is set.
@@ -166,7 +166,7 @@ Module mdlBPKonstAdressen
         ' If MitInit is False, or the handles were already loaded, only AdrNr and Suchbeg are
         ' fetched again. Errors there are ignored and leave the previous handle in place.
         If MitInit And Not BPTabelleInitialisiert.Contains("ADRESSEN_INIT") Then
-            BPKonstADressen_init()
+            BPKonstAdressen_init()
             BPTabelleInitialisiert.Add("ADRESSEN_INIT")
         Else
             Try

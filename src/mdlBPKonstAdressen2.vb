@@ -37,7 +37,7 @@ Module mdlBPKonstAdressen2
     Public BPAdressen2_SktoTg2 As AutoField = Nothing
     Public BPAdressen2_SktoSz2 As AutoField = Nothing
     Public BPAdressen2_NettoTg As AutoField = Nothing
-    Public Sub BPKonstADressen2_init()
+    Public Sub BPKonstAdressen2_init()
         ' Any field that cannot be found leaves its handle Nothing and the remaining lookups still
         ' run. No message is recorded.
         On Error Resume Next
@@ -101,7 +101,7 @@ Module mdlBPKonstAdressen2
         End If
         'Function initialization (use this to put all frequently used fields into constant vars.
         If MitInit = True And BPTabelleInitialisiert.Contains("ADRESSEN2_INIT") = False Then
-            BPKonstADressen2_init()
+            BPKonstAdressen2_init()
             BPTabelleInitialisiert.Add("ADRESSEN2_INIT")
         End If
 

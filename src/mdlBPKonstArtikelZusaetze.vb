@@ -1,7 +1,7 @@
 Imports BpNT.MBSInterfaces
 ''' <summary>
 ''' Shared dataset over the ArtikelZusaetze (accessory) table. The cached handles stay Nothing until
-''' BPKonstArtikelArtikelZusaetze_init runs.
+''' BPKonstArtikelZusaetze_init runs.
 ''' </summary>
 Module mdlBPKonstArtikelZusaetze
     Public BPArtikelZusaetze As BpNT.AutoDataSet
@@ -21,8 +21,8 @@ Module mdlBPKonstArtikelZusaetze
 
 
 
-    'BPKonstArtikelArtikelZusaetze_init
-    Sub BPKonstArtikelArtikelZusaetze_init()
+    'BPKonstArtikelZusaetze_init
+    Sub BPKonstArtikelZusaetze_init()
         ' On Error Resume Next
 
 
@@ -68,7 +68,7 @@ Module mdlBPKonstArtikelZusaetze
         'Nur initialisieren, wenn bisher noch nicht geschehen
         If MitInit = True And BPTabelleInitialisiert.Contains("ARTIKELZUSAETZE_INIT") = False Then
             'Feldvariablen für Tabelle ArtikelZusaetze initialisieren
-            BPKonstArtikelArtikelZusaetze_init()
+            BPKonstArtikelZusaetze_init()
             BPTabelleInitialisiert.Add("ARTIKELZUSAETZE_INIT")
         End If
 

@@ -62,13 +62,13 @@ Module mdlBPKonstArtikelkategorien2
         Return True
     End Function
 
-    Public BPSelFeldArtikel2Kategorien As New SortedList
+    Public BPSelFeldArtikelkategorien2 As New SortedList
 
     Public Sub BPSelFeldArtikelkategorien2Laden()
         Dim i As Integer = 0
         Dim s As String = ""
 
-        BPSelFeldArtikel2Kategorien.Clear()
+        BPSelFeldArtikelkategorien2.Clear()
 
         ' Probes SEL1 to SEL300 by name instead of walking the field list, so SEL fields numbered
         ' above 300 are never collected.
@@ -96,7 +96,7 @@ kein_Sel_Feld:
                 Try
                     ' The list is cleared first and keyed by the loop number, so keys are unique
                     ' and this Add does not collide.
-                    BPSelFeldArtikel2Kategorien.Add(i, BPSelFeld)
+                    BPSelFeldArtikelkategorien2.Add(i, BPSelFeld)
                 Catch ex As Exception
                 End Try
 

@@ -50,7 +50,7 @@ Module mdlBPKonstArtikellieferanten
         BPArtikelLieferanten_StdPreis = BPArtikelLieferanten.Fields!StdPreis
         BPArtikelLieferanten_EK0_EffEKl1 = BPArtikelLieferanten.Fields!EK0EffEKL1
         BPArtikelLieferanten_StdEffEKL1 = BPArtikelLieferanten.Fields!StdEffEKL1
-        BPArtikelLieferanten_EK0_BstNr = BPArtikeLLieferanten.Fields!EK0BstNr
+        BPArtikelLieferanten_EK0_BstNr = BPArtikelLieferanten.Fields!EK0BstNr
         BPArtikelLieferanten_Einh = BPArtikelLieferanten.Fields!Einh
         BPArtikelLieferanten_LiefZt = BPArtikelLieferanten.Fields!LiefZt
         BPArtikelLieferanten_EK0_ZusSz = BPArtikelLieferanten.Fields!EK0ZusSz
