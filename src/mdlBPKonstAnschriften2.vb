@@ -73,7 +73,7 @@ Module mdlBPKonstAnschriften2
             Try
                 BPAnschriften2 = BPapp.DataSetInfos("Anschriften").CreateDataSet()
             Catch ex As System.Exception
-                Meldung = "Fehler beim Versuch die Tabelle Anschriften (2) zu initialisieren." & Chr(13) & Chr(10) & ex.Message
+                Meldung = "Fehler beim Versuch die Tabelle Anschriften (2) zu initialisieren." & vbCrLf & ex.Message
                 Protokoll.WriteEntry("BPAnschriften2_Initialisieren: " & Meldung, 999)
                 MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)
 
@@ -154,19 +154,19 @@ Module mdlBPKonstAnschriften2
     ''' apart, and logs each failure. The worst case is about 83 minutes.
     ''' </summary>
     Public Function BPAnschriften2_Edit() As String
-        Dim ErsterVersuch As Integer = 0
+        Dim Versuch As Integer = 0
         Dim Antwort As String = ""
 
-        For ErsterVersuch = 0 To 1000
+        For Versuch = 0 To 1000
             Try
                 BPAnschriften2.Edit()
                 Antwort = ""
             Catch ex As System.Exception
                 Call BPAnschriften2.Cancel()
-                Meldung = "(" & ErsterVersuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften2 zu editieren." & Chr(13) & Chr(10) & ex.Message
+                Meldung = "(" & Versuch.ToString & ") " & "Es gab einen Fehler beim Versuch einen Datensatz der Tabelle Anschriften2 zu editieren." & vbCrLf & ex.Message
                 Protokoll.WriteErrorEntry("BPAnschriften2_Edit: " & Meldung)
 
-                If ErsterVersuch = 1000 Then
+                If Versuch = 1000 Then
                     Antwort = Meldung
                     Exit For
                 Else

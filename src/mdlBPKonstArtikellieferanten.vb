@@ -50,7 +50,7 @@ Module mdlBPKonstArtikellieferanten
         BPArtikelLieferanten_StdPreis = BPArtikelLieferanten.Fields!StdPreis
         BPArtikelLieferanten_EK0_EffEKl1 = BPArtikelLieferanten.Fields!EK0EffEKL1
         BPArtikelLieferanten_StdEffEKL1 = BPArtikelLieferanten.Fields!StdEffEKL1
-        BPArtikelLieferanten_EK0_BstNr = BPArtikeLLieferanten.Fields!EK0BstNr
+        BPArtikelLieferanten_EK0_BstNr = BPArtikelLieferanten.Fields!EK0BstNr
         BPArtikelLieferanten_Einh = BPArtikelLieferanten.Fields!Einh
         BPArtikelLieferanten_LiefZt = BPArtikelLieferanten.Fields!LiefZt
         BPArtikelLieferanten_EK0_ZusSz = BPArtikelLieferanten.Fields!EK0ZusSz
@@ -171,11 +171,8 @@ Module mdlBPKonstArtikellieferanten
     ''' </summary>
     Function BPAnzahl_EKPreise() As Integer
 
-        Dim meldung As String = ""
-        Dim Zaehler As Integer = 0
         Dim Anzahl_Einkaufspreise As Integer
 
-        Zaehler = 0
         ' Sets the global to 1 before the read. The caller at the first dataset creation then
         ' overwrites it with the return value.
         BPAnzahl_freigeschalteter_Einkaufspreise = 1

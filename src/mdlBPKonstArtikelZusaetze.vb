@@ -1,18 +1,18 @@
 Imports BpNT.MBSInterfaces
 ''' <summary>
 ''' Shared dataset over the ArtikelZusaetze (accessory) table. The cached handles stay Nothing until
-''' BPKonstArtikelArtikelZusaetze_init runs.
+''' BPKonstArtikelZusaetze_init runs.
 ''' </summary>
 Module mdlBPKonstArtikelZusaetze
     Public BPArtikelZusaetze As BpNT.AutoDataSet
 
-   Public BPArtikelZusaetze_ZArtNr As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_ArtNr As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_Mge As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_Einh As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_GRPBEZ As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_Pos As BpNT.AutoField = Nothing
-   Public BPArtikelZusaetze_VgbEinfKz As BpNT.AutoField = Nothing '1 = KreisVersand-Standard ist im Standard-VK-Paket der Hauptposition enthalten
+    Public BPArtikelZusaetze_ZArtNr As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_ArtNr As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_Mge As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_Einh As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_GRPBEZ As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_Pos As BpNT.AutoField = Nothing
+    Public BPArtikelZusaetze_VgbEinfKz As BpNT.AutoField = Nothing '1 = KreisVersand-Standard ist im Standard-VK-Paket der Hauptposition enthalten
     '0 = Kreisversand-Standard ist nicht im Standard-VK-Paket der Hauptposition enthalten
     Public BPArtikelZusaetze_FaktAbfKz As BpNT.AutoField = Nothing '1 = Faktor wird bei Abfrage berücksichtigt.
     '0 = Faktor wird nicht bei Abfragen berücksichtigt
@@ -21,8 +21,8 @@ Module mdlBPKonstArtikelZusaetze
 
 
 
-    'BPKonstArtikelArtikelZusaetze_init
-    Sub BPKonstArtikelArtikelZusaetze_init()
+    'BPKonstArtikelZusaetze_init
+    Sub BPKonstArtikelZusaetze_init()
         ' On Error Resume Next
 
 
@@ -68,7 +68,7 @@ Module mdlBPKonstArtikelZusaetze
         'Nur initialisieren, wenn bisher noch nicht geschehen
         If MitInit = True And BPTabelleInitialisiert.Contains("ARTIKELZUSAETZE_INIT") = False Then
             'Feldvariablen für Tabelle ArtikelZusaetze initialisieren
-            BPKonstArtikelArtikelZusaetze_init()
+            BPKonstArtikelZusaetze_init()
             BPTabelleInitialisiert.Add("ARTIKELZUSAETZE_INIT")
         End If
 

@@ -1,4 +1,4 @@
-Module mdlBPKonstKkostenstellen
+Module mdlBPKonstKostenstellen
   Public BPKostenstellen As BpNT.AutoDataSet
   Public BPKostenstellen_KstNr As BpNT.AutoField = Nothing
   Public BPKostenstellen_Bez As BpNT.AutoField = Nothing
@@ -19,7 +19,7 @@ Module mdlBPKonstKkostenstellen
       Try
         BPKostenstellen = BPapp.DataSetInfos.Item("Kostenstellen").CreateDataSet
       Catch ex As Exception
-        Meldung = "Fehler beim Versuch die Tabelle Kostenstellen zu initialisieren." & Chr(13) & Chr(10)
+        Meldung = "Fehler beim Versuch die Tabelle Kostenstellen zu initialisieren." & vbCrLf
         Meldung = Meldung & ex.Message
         Protokoll.WriteEntry("BPKostenstellen_Initialisieren: " & Meldung, 999)
         MsgBox(Meldung, MsgBoxStyle.Critical, "Fehler beim Zugriff auf " & BPProgrammversion)
