@@ -94,8 +94,8 @@ Partial Module mdlBPNext
         Select Case BPTabellenname
             Case "ARTIKEL"
                 Try
-                    BPFeldname_Info.BPFeldTyp = mdlbpkonstArtikel.BPArtikel.Fields.Item(BPFeldname).FieldType
-                    BPFeldname_Info.BPFeldBeschreibung = mdlbpkonstArtikel.BPArtikel.Fields.Item(BPFeldname).FieldInfo.Info
+                    BPFeldname_Info.BPFeldTyp = mdlBPKonstArtikel.BPArtikel.Fields.Item(BPFeldname).FieldType
+                    BPFeldname_Info.BPFeldBeschreibung = mdlBPKonstArtikel.BPArtikel.Fields.Item(BPFeldname).FieldInfo.Info
                 Catch ex As Exception
                     ' Both values are reset together, so a field whose type was read but whose
                     ' description failed still comes back as "*" in both parts instead of half
