@@ -381,18 +381,18 @@ Partial Module mdlFBDatenbank
                     ' boolean, 4 date, any other string. The codes are read from the clone, so
                     ' they stay valid for every row.
                     Select Case CType(Entry.Value, Integer)
-                        Case 1
+                        Case FBMultipeFieldsType.INTEGER
                             ' Each value is replaced by the column data, so after the call the
                             ' type codes are gone. If no row matches, the codes stay as values. If
                             ' several rows match, the last one read wins.
                             FBMultipleFieldNames_HASH(Entry.Key) = IntegerNotDBNull(FBRead_MulipleStringData_READER(Entry.Key.ToString()), 0)
-                        Case 3
+                        Case FBMultipeFieldsType.BOOLEAN
                             FBMultipleFieldNames_HASH(Entry.Key) = BooleanNotDBnull(FBRead_MulipleStringData_READER(Entry.Key.ToString()), False)
-                        Case 4
+                        Case FBMultipeFieldsType.DATE
                             FBMultipleFieldNames_HASH(Entry.Key) = DateNOTDBNull(FBRead_MulipleStringData_READER(Entry.Key.ToString()), #1/1/1900#)
-                        Case 2
+                        Case FBMultipeFieldsType.DOUBLE
                             FBMultipleFieldNames_HASH(Entry.Key) = DoubleNOTDBNull(FBRead_MulipleStringData_READER(Entry.Key.ToString()), 0)
-                        Case 0
+                        Case FBMultipeFieldsType.STRING
                             FBMultipleFieldNames_HASH(Entry.Key) = StringNOTDBNull(FBRead_MulipleStringData_READER(Entry.Key.ToString()), "")
                         Case Else
                             FBMultipleFieldNames_HASH(Entry.Key) = StringNOTDBNull(FBRead_MulipleStringData_READER(Entry.Key.ToString()), "")

@@ -443,7 +443,7 @@ Partial Module mdlFBDatenbank
         ' The name is compared as given, not uppercased, so only the exact spelling BPPARAMETER
         ' triggers FBFillDataset.
         If tablename = "BPPARAMETER" Then
-            FBFillDataset("BPParameter", 10, "", "", "", Nothing, Nothing)
+            FBFillDataset("BPParameter", FBDataAdapter_BPParameter, "", "", "", Nothing, Nothing)
         End If
         Return True
     End Function
