@@ -26,10 +26,7 @@ Partial Module mdlFBDatenbank
 
         Dim Datum As DateTime = Nothing
 
-        Dim Nummer As Double
-        Dim Text As String
         Dim Tag As String = ""
-        Text = ""
 
         For Each ctl In AllControls(FRM)
 
@@ -119,7 +116,7 @@ Partial Module mdlFBDatenbank
 
                     ' For a dtp control that is not a DateTimePicker, Datum keeps the previous
                     ' control's date, or DateTime.MinValue if it is the first.
-                    If CType(ctl, Object).GetType().ToString = "System.Windows.Forms.DateTimePicker" Then
+                    If ctl.GetType().ToString = "System.Windows.Forms.DateTimePicker" Then
 
                         Datum = CType(ctl, DateTimePicker).Value
                     End If

@@ -43,7 +43,7 @@ Partial Module mdlFBDatenbank
             Meldung = ex.Message & vbNewLine & GetCallingProcedure()
             ' The upper-cased message is checked for the German word "Objektverweis", from the
             ' .NET null reference message. Only this case counts as fatal and ends the program.
-            If InStr(Meldung.ToString.ToUpper, "OBJEKTVERWEIS") > 0 Then
+            If InStr(Meldung.ToUpper, "OBJEKTVERWEIS") > 0 Then
                 Try
                     Protokoll.WriteErrorEntry("FBExecuteSQLNonQuery: " & Meldung)
                 Catch

@@ -389,15 +389,13 @@ Partial Module mdlFBDatenbank
     End Function
 
     Public Function FBDeleteDuplicateRow(ByVal tablename As String, tablefield As String) As Boolean
-        Dim erfolg As Boolean = False
         Dim SQL As String
         ' RDB$DB_KEY is Firebird's internal row key. A row is deleted when another row has the
         ' same value and a higher key, so only the row with the highest key survives for each
         ' value. Rows whose field is NULL never match, so they stay.
         SQL =
 "DELETE FROM " + tablename + " t1 WHERE EXISTS (SELECT 1 FROM " + tablename + " t2 WHERE t1." + tablefield + " = t2." + tablefield + " AND t1.RDB$DB_KEY < t2.RDB$DB_KEY);"
-        erfolg = FBExecuteSQLNonQuery(SQL, Nothing)
-        Return erfolg
+        Return FBExecuteSQLNonQuery(SQL, Nothing)
     End Function
 
     Public Function FBRemoveDuplicateValue_FirstValue_is_ok(ByVal tablename As String, tablefield As String) As Boolean

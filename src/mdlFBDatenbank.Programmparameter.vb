@@ -295,7 +295,6 @@ Partial Module mdlFBDatenbank
         '
         '        PRIMARY KEY (Paraname)
         Dim SQL As String = ""
-        Dim rst As New FirebirdSql.Data.FirebirdClient.FbCommand
 
         Dim cmd As FirebirdSql.Data.FirebirdClient.FbCommand
 
@@ -470,7 +469,6 @@ Partial Module mdlFBDatenbank
             FBCon = FB_Tabellen
         End If
         Dim pname As String = ""
-        Dim sql As String = ""
         Dim IntValue As Integer
 
         For Each mdlAllgemein.ctl In mdlAllgemein.AllControls(frm)
@@ -503,7 +501,6 @@ Partial Module mdlFBDatenbank
                 Try
                     DirectCast(mdlAllgemein.ctl, NumericUpDown).Value = CDec(FBGetProgrammParameter(pname, FBProgramParameterType.DOUBLE, Tabellenname, FBCon))
                 Catch ex As Exception
-                    Dim sMeldung As String = ex.Message
                     ' A value outside the control's range resets the control to its Minimum. Any
                     ' other failure leaves the control's value as it was.
                     If TypeOf ex Is ArgumentOutOfRangeException Then

@@ -139,7 +139,6 @@ Partial Module mdlFBDatenbank
         Dim cmd As FbCommand = Nothing
         Dim id As Integer = 0
         Dim fr As FbDataReader = Nothing
-        Dim ergebnis As Integer
         Dim sqlstr As String = ""
         Dim laenge As Integer = 0
         ' Verbindung aufbauen
@@ -223,17 +222,14 @@ Aufraeumen:
         Catch ex As System.Exception
         End Try
 
-        ergebnis = laenge
-        Return ergebnis
+        Return laenge
     End Function
     Public Function FBFeldgroesse_Aendern(Tabellenname As String, Tabellenfeld As String, Neue_Groesse As Integer) As Boolean
-        Dim retwert As Boolean
         ' Firebird rejects a size smaller than the column's current length. The return value is
         ' whatever FBExecuteSQLNonQuery reports.
         Dim sqlstring As String = ("ALTER TABLE " & Tabellenname & "  ALTER COLUMN " &
                                    Tabellenfeld & " TYPE VARCHAR(" & Neue_Groesse & ");")
-        retwert = FBExecuteSQLNonQuery(sqlstring, Nothing)
-        Return retwert
+        Return FBExecuteSQLNonQuery(sqlstring, Nothing)
 
     End Function
     Public Function FBInitField(ByVal Tabellenname As String, ByVal Tabellenfeld As String,
@@ -474,8 +470,7 @@ Aufraeumen:
 
             ' wenn ein Generator angelegt wurde dn kann dieser in einen TRIGGER eingebaut werden
             If tmpwert = True Then
-                Dim tmpwert2 As Boolean = False
-                tmpwert2 = FBCreateTrigger(UCase(Tabellenname), autoincfieldname, Kurzname, FB_Connection)
+                FBCreateTrigger(UCase(Tabellenname), autoincfieldname, Kurzname, FB_Connection)
             End If
         End If
         Return retwert

@@ -351,7 +351,7 @@ Partial Module mdlFBDatenbank
         Dim backup As FbBackup = New FbBackup()
         ' The backup sits next to the database with the extension .FBK. For example,
         ' "C:\DB\DATA.FDB" gives "C:\DB\DATA.FBK".
-        BKFBFile = Path.GetDirectoryName(FBcsb.Database.ToString) & "\" & Path.GetFileNameWithoutExtension(FBcsb.Database.ToString) & ".FBK"
+        BKFBFile = Path.GetDirectoryName(FBcsb.Database) & "\" & Path.GetFileNameWithoutExtension(FBcsb.Database) & ".FBK"
 		If File.Exists(BKFBFile) Then File.Delete(BKFBFile)
 		backup.ConnectionString = FBcsb.ToString
         backup.BackupFiles.Add(New FbBackupFile(BKFBFile, 2048))
@@ -370,7 +370,6 @@ Partial Module mdlFBDatenbank
 		Dim FBG_EXE As String = Application.StartupPath & "\gbak.exe"
 		Dim Params As String
 		Dim LogParams As String
-		Dim ERR_Text As String = ""
 		Dim StdOut As String
 		Dim StdErr As String
 		Dim myprocess As Process
