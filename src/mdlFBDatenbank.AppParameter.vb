@@ -26,7 +26,7 @@ Partial Module mdlFBDatenbank
 
         Dim Datum As DateTime = Nothing
 
-        Dim Tag As String = ""
+        Dim pname As String = ""
 
         For Each ctl In AllControls(FRM)
 
@@ -58,8 +58,8 @@ Partial Module mdlFBDatenbank
 
                     ' The parameter name is the control name minus its three-letter prefix,
                     ' upper-cased, e.g. txtMailServer matches MAILSERVER.
-                    Tag = Mid(ctl.Name, 4).ToUpper
-                    Update_SQL &= " where paraname = '" & Tag & "';"
+                    pname = Mid(ctl.Name, 4).ToUpper
+                    Update_SQL &= " where paraname = '" & pname & "';"
                     FBExecuteSQLNonQuery(Update_SQL, FBCON)
 
                 ElseIf ctl.Name.StartsWith("combo", StringComparison.CurrentCultureIgnoreCase) Then
@@ -71,8 +71,8 @@ Partial Module mdlFBDatenbank
 
                     ' The combo prefix has five letters, so the name starts at character 6, e.g.
                     ' comboDrucker matches DRUCKER.
-                    Tag = Mid(ctl.Name, 6).ToUpper
-                    Update_SQL &= " where paraname = '" & Tag & "';"
+                    pname = Mid(ctl.Name, 6).ToUpper
+                    Update_SQL &= " where paraname = '" & pname & "';"
                     FBExecuteSQLNonQuery(Update_SQL, FBCON)
 
                 ElseIf ctl.Name.StartsWith("nud", StringComparison.CurrentCultureIgnoreCase) Then
@@ -83,8 +83,8 @@ Partial Module mdlFBDatenbank
                     ' The numeric value goes into the SQL unquoted, with a dot as decimal separator.
                     Update_SQL &= feldname & " = " & Feldwert
 
-                    Tag = Mid(ctl.Name, 4).ToUpper
-                    Update_SQL &= " where paraname = '" & Tag & "';"
+                    pname = Mid(ctl.Name, 4).ToUpper
+                    Update_SQL &= " where paraname = '" & pname & "';"
                     FBExecuteSQLNonQuery(Update_SQL, FBCON)
 
                 ElseIf ctl.Name.StartsWith("chk", StringComparison.CurrentCultureIgnoreCase) Then
@@ -103,9 +103,9 @@ Partial Module mdlFBDatenbank
 
                         Update_SQL &= feldname & " = " & Feldwert
 
-                        Tag = Mid(ctl.Name, 4).ToUpper
+                        pname = Mid(ctl.Name, 4).ToUpper
 
-                        Update_SQL &= " where paraname = '" & Tag & "';"
+                        Update_SQL &= " where paraname = '" & pname & "';"
                         FBExecuteSQLNonQuery(Update_SQL, FBCON)
                     End If
 
@@ -124,8 +124,8 @@ Partial Module mdlFBDatenbank
                     ' The date is turned into text in the form Firebird reads in any culture.
                     Update_SQL &= feldname & " = '" & Datum.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
 
-                    Tag = Mid(ctl.Name, 4).ToUpper
-                    Update_SQL &= " where paraname = '" & Tag & "';"
+                    pname = Mid(ctl.Name, 4).ToUpper
+                    Update_SQL &= " where paraname = '" & pname & "';"
                     FBExecuteSQLNonQuery(Update_SQL, FBCON)
 
                 End If

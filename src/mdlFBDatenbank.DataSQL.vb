@@ -99,7 +99,7 @@ Partial Module mdlFBDatenbank
                                         Optional ByVal Tablename As String = "BPPARAMETER",
                                         Optional ByVal ID As Long = 0,
                                         Optional ByVal FBCON As FbConnection = Nothing) As Integer
-        Dim anzahl As Integer
+        Dim Wert As Integer
         Dim zaehler As Integer
         If IsNothing(FBCON) Then
             FBCON = FB_Tabellen
@@ -142,9 +142,9 @@ Partial Module mdlFBDatenbank
         FB_EXECUTE = True
         dbCommand = New FbCommand(SQL, FBCON)
         Try
-            anzahl = IntegerNotDBNull(dbCommand.ExecuteScalar, 0)
+            Wert = IntegerNotDBNull(dbCommand.ExecuteScalar, 0)
         Catch ex As Exception
-            anzahl = 0
+            Wert = 0
             Meldung = ex.Message & vbCrLf & GetCallingProcedure()
             Meldung = Meldung & " Feldname: " & Feldname & " - Tablename: " & Tablename & " - ID: " & ID.ToString
             Try
@@ -158,14 +158,14 @@ Partial Module mdlFBDatenbank
                 MessageBox.Show(Meldung, "Schwerwiegender Fehler!", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 Programm_Abbruch()
             End If
-            anzahl = 0
+            Wert = 0
         End Try
         Try
             dbCommand.Dispose()
         Catch ex As Exception
         End Try
         FB_EXECUTE = False
-        Return anzahl
+        Return Wert
     End Function
 
     ''' <summary>
@@ -181,7 +181,7 @@ Partial Module mdlFBDatenbank
         Dim SQL As String = ""
         Dim dbCommand As FbCommand
         Dim zaehler As Integer = 0
-        Dim x As Integer
+        Dim Zahl As Integer
         If ID = 0 Then
             If Tablename = "BPPARAMETER" And Not BPParameter_ID = 0 Then
                 ID = BPParameter_ID
@@ -215,9 +215,9 @@ Partial Module mdlFBDatenbank
         FB_EXECUTE = True
         dbCommand = New FbCommand(SQL, FBCon)
         Try
-            x = IntegerNotDBNull(dbCommand.ExecuteScalar, 0)
+            Zahl = IntegerNotDBNull(dbCommand.ExecuteScalar, 0)
         Catch ex As Exception
-            x = 0
+            Zahl = 0
             Meldung = ex.Message & vbCrLf & GetCallingProcedure()
             Meldung = Meldung & " Feldname: " & Feldname & " - Tablename: " & Tablename & " - ID: " & ID.ToString
             Try
@@ -233,7 +233,7 @@ Partial Module mdlFBDatenbank
             End If
         End Try
         Dim Wert As Boolean
-        If Not x = 0 Then Wert = True Else Wert = False
+        If Not Zahl = 0 Then Wert = True Else Wert = False
         Try
             dbCommand.Dispose()
         Catch ex As Exception

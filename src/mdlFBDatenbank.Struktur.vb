@@ -70,19 +70,19 @@ Partial Module mdlFBDatenbank
 
         If IsNothing(FBCON) Then FBCON = FB_Tabellen
         Dim tbonr As Long
-        Dim id As Integer
+        Dim zaehler As Integer
 
         ' This is read before gen_id so the generator can be compared with the highest number
         ' already stored.
         Dim maxnr As Long = FBGetMaxNummer(UCase(Tabellenname), UCase(Tabellenfeld), FBCON)
-        id = 0
+        zaehler = 0
         Dim sqlTCMD As String = "SELECT gen_id(" & Generatorname & ", 1) AS id FROM Rdb$database"
 
         Dim Cmd As New FbCommand(sqlTCMD, FBCON)
-        id = 0
-        While FB_EXECUTE And id < 500
+        zaehler = 0
+        While FB_EXECUTE And zaehler < 500
             System.Threading.Thread.Sleep(10)
-            id = id + 1
+            zaehler = zaehler + 1
         End While
         FB_EXECUTE = True
         Try
@@ -105,10 +105,10 @@ Partial Module mdlFBDatenbank
             sqlTCMD = "SET GENERATOR " & Generatorname & " TO " & CStr(maxnr + 2) & ";"
 
             Cmd = New FbCommand(sqlTCMD, FBCON)
-            id = 0
-            While FB_EXECUTE And id < 500
+            zaehler = 0
+            While FB_EXECUTE And zaehler < 500
                 System.Threading.Thread.Sleep(10)
-                id = id + 1
+                zaehler = zaehler + 1
             End While
             FB_EXECUTE = True
             Try
@@ -137,7 +137,7 @@ Partial Module mdlFBDatenbank
                                      , ByVal Tabellenfeld As String, Optional ByVal FBCON As FbConnection = Nothing) As Integer
         ' liefert die Länge des gesuchten Textfeldes
         Dim cmd As FbCommand = Nothing
-        Dim id As Integer = 0
+        Dim zaehler As Integer = 0
         Dim fr As FbDataReader = Nothing
         Dim sqlstr As String = ""
         Dim laenge As Integer = 0
@@ -173,10 +173,10 @@ Partial Module mdlFBDatenbank
             ' because every call there is wrapped in Try.
             GoTo Aufraeumen
         End Try
-        id = 0
-        While FB_EXECUTE And id < 500
+        zaehler = 0
+        While FB_EXECUTE And zaehler < 500
             System.Threading.Thread.Sleep(10)
-            id = id + 1
+            zaehler = zaehler + 1
         End While
         FB_EXECUTE = True
         Try
@@ -359,13 +359,13 @@ Aufraeumen:
         ' User relations have a NULL or 0 system flag; views (with view BLR) are left out.
         Dim sqlstring As String _
           = "select rdb$relation_name from rdb$relations where (rdb$system_flag is null or rdb$system_flag = 0) and rdb$view_blr is null "
-        Dim id As Integer = 0
+        Dim zaehler As Integer = 0
         Dim sqlcommand As New FbCommand(sqlstring, FB_Connection)
         Dim ergebnis As Boolean = False
-        id = 0
-        While FB_EXECUTE And id < 500
+        zaehler = 0
+        While FB_EXECUTE And zaehler < 500
             System.Threading.Thread.Sleep(10)
-            id = id + 1
+            zaehler = zaehler + 1
         End While
         FB_EXECUTE = True
         Dim FBreader As FbDataReader = Nothing

@@ -7,29 +7,29 @@ Partial Module mdlFBDatenbank
 
 	Public Function FBCreateTriggerStringList(Tabellenname As String, TRIGGERNAME As String, SL As List(Of String), Optional FB_Connection As FbConnection = Nothing) As Boolean
 		Dim SQL_Tabelle As String
-		Dim Result1 As String
+		Dim Triggervorhanden As String
 		Dim i As Integer
 		Dim fs As FileStream
 		Dim sw As StreamWriter
-		Dim CL As FbConnection
+		Dim Verbindung As FbConnection
 		Dim myScript As FbScript
 		Dim fbbe As FbBatchExecution
 		'
-		Result1 = ""
+		Triggervorhanden = ""
 		SQL_Tabelle = ""
 		i = 0
 
 		SQL_Tabelle = "SELECT first 1 (RDB$TRIGGER_NAME) FROM RDB$TRIGGERS "
 		SQL_Tabelle = SQL_Tabelle & "where RDB$Relation_Name = '" & Replace(Tabellenname, "'", "''") & "' and RDB$TRIGGER_NAME='" & Replace(TRIGGERNAME, "'", "''") & "';"
-		Result1 = FBGetOneStringValue(SQL_Tabelle, "", FB_Connection)
+		Triggervorhanden = FBGetOneStringValue(SQL_Tabelle, "", FB_Connection)
 		' If a trigger with this name already exists on the table, the function returns True
 		' without changing or recreating it.
-		If Result1 <> "" Then Return True
+		If Triggervorhanden <> "" Then Return True
 
 		If IsNothing(FB_Connection) Then
-			CL = FB_Tabellen
+			Verbindung = FB_Tabellen
 		Else
-			CL = FB_Connection
+			Verbindung = FB_Connection
 		End If
 		' The script goes through a fixed file, so it is removed before writing and again after
 		' running. A leftover file from an earlier call is never executed.
@@ -49,7 +49,7 @@ Partial Module mdlFBDatenbank
 		' semicolons run as one statement each.
 		myScript = FbScript.LoadFromFile(CommonAppDataFolder & "\FBSCRIPT.TXT")
 		myScript.Parse()
-		fbbe = New FbBatchExecution(CL)
+		fbbe = New FbBatchExecution(Verbindung)
 		fbbe.AppendSqlStatements(myScript)
 		Try
 			fbbe.Execute()
@@ -87,19 +87,19 @@ Partial Module mdlFBDatenbank
         Dim myCommand1 As FbCommand
         Dim LoadOK As Boolean
         Dim tempstr As String
-        Dim i1 As Integer
+        Dim zaehler As Integer
 
         SQL_Tabelle = "SELECT * FROM RDB$TRIGGERS WHERE RDB$SYSTEM_FLAG IS NULL OR RDB$SYSTEM_FLAG = 0"
         tempstr = ""
-        i1 = 0
+        zaehler = 0
         myCommand1 = New FbCommand(SQL_Tabelle, FB_Connection)
         LoadOK = False
         Dim Myreader As FbDataReader = Nothing
-        i1 = 0
+        zaehler = 0
 
-        While FB_EXECUTE And i1 < 500
+        While FB_EXECUTE And zaehler < 500
             System.Threading.Thread.Sleep(10)
-            i1 += 1
+            zaehler += 1
         End While
 
         FB_EXECUTE = True
@@ -148,20 +148,20 @@ Partial Module mdlFBDatenbank
 		Dim myCommand1 As FbCommand
 		Dim LoadOK As Boolean
 		Dim tempstr As String
-		Dim i1 As Integer
+		Dim zaehler As Integer
 
         If IsNothing(FB_Connection) Then FB_Connection = FB_Tabellen
         SQL_Tabelle = "SELECT RDB$GENERATOR_NAME   FROM RDB$GENERATORS WHERE RDB$SYSTEM_FLAG=0;"
 		tempstr = ""
-		i1 = 0
+		zaehler = 0
         myCommand1 = New FbCommand(SQL_Tabelle, FB_Connection)
         LoadOK = False
         Dim Myreader As FbDataReader = Nothing
-        i1 = 0
+        zaehler = 0
 
-        While FB_EXECUTE And i1 < 500
+        While FB_EXECUTE And zaehler < 500
             System.Threading.Thread.Sleep(10)
-            i1 += 1
+            zaehler += 1
         End While
 
         FB_EXECUTE = True
@@ -480,44 +480,44 @@ Partial Module mdlFBDatenbank
     End Function
 
     Public Function FBGetRecordcount(Tabellenname As String, Optional SQL_Ausdruck As String = "", Optional fbcon As FirebirdSql.Data.FirebirdClient.FbConnection = Nothing) As Integer
-        Dim anztest As Integer
+        Dim zaehler As Integer
         Dim anzreal As Integer
-        Dim myCommand4 As FbCommand
-        Dim T4 As String
+        Dim myCommand As FbCommand
+        Dim SQLAbfrage As String
         Dim i As Integer
 
         If IsNothing(fbcon) Then
             fbcon = FB_Tabellen
         End If
 
-        anztest = 0
+        zaehler = 0
         i = 0
         If SQL_Ausdruck <> "" Then
-            T4 = Trim(SQL_Ausdruck)
+            SQLAbfrage = Trim(SQL_Ausdruck)
             ' A trailing semicolon is removed because the query becomes a derived table. For
             ' example, "SELECT * FROM A;" turns into "SELECT COUNT(*) AS ANZ FROM ( SELECT * FROM
             ' A );".
-            If Right(T4, 1) = ";" Then
-                T4 = Left(T4, Len(T4) - 1)
+            If Right(SQLAbfrage, 1) = ";" Then
+                SQLAbfrage = Left(SQLAbfrage, Len(SQLAbfrage) - 1)
             End If
-            T4 = "SELECT COUNT(*) AS ANZ FROM ( " & T4 & " );"
+            SQLAbfrage = "SELECT COUNT(*) AS ANZ FROM ( " & SQLAbfrage & " );"
         Else
             ' Without an expression, the table name is inserted unquoted.
-            T4 = "SELECT COUNT(*) AS ANZ FROM ( SELECT * FROM " & Tabellenname & " );"
+            SQLAbfrage = "SELECT COUNT(*) AS ANZ FROM ( SELECT * FROM " & Tabellenname & " );"
         End If
 
         Do
-            anztest = 0
-            While FB_EXECUTE And anztest < 500
+            zaehler = 0
+            While FB_EXECUTE And zaehler < 500
                 System.Threading.Thread.Sleep(10)
-                anztest += 1
+                zaehler += 1
             End While
 
             FB_EXECUTE = True
-            myCommand4 = New FbCommand(T4, fbcon)
+            myCommand = New FbCommand(SQLAbfrage, fbcon)
 
             Try
-                anzreal = IntegerNotDBNull(myCommand4.ExecuteScalar(), 0)
+                anzreal = IntegerNotDBNull(myCommand.ExecuteScalar(), 0)
             Catch ex As Exception
                 anzreal = 0
                 ' An error mentioning a data reader (another reader still open on the connection)
@@ -528,7 +528,7 @@ Partial Module mdlFBDatenbank
                     i += 1
                     If i < 100 Then
                         Try
-                            myCommand4.Dispose()
+                            myCommand.Dispose()
                         Catch ex2 As Exception
 
                         End Try
@@ -543,7 +543,7 @@ Partial Module mdlFBDatenbank
                     i += 1
                     If i < 100 Then
                         Try
-                            myCommand4.Dispose()
+                            myCommand.Dispose()
                         Catch ex2 As Exception
 
                         End Try
@@ -568,7 +568,7 @@ Partial Module mdlFBDatenbank
         Loop
 
         Try
-            myCommand4.Dispose()
+            myCommand.Dispose()
         Catch ex As Exception
 
         End Try
@@ -584,11 +584,11 @@ Partial Module mdlFBDatenbank
     ''' </summary>
     Public Function FBLock_Setzen(Tabellenname As String, IDVALUE As Long) As String
         Dim myCMD As FbCommand
-        Dim T As String
+        Dim SQLAbfrage As String
         Dim TL As String
         Dim Myreader As FbDataReader
 
-        T = ""
+        SQLAbfrage = ""
         TL = ""
 
         myCMD = New FbCommand(Tabellenname & "_LOCK_SETZEN", FB_Tabellen)
@@ -622,8 +622,8 @@ Partial Module mdlFBDatenbank
         ' When the lock is held elsewhere, the current holder is read and returned as
         ' "LOCKDATETIME|LOCKINFO". If no row has this ID, the result is empty, the same as
         ' success.
-        T = "SELECT  LOCKDATETIME,LOCKINFO,ID  FROM " & Tabellenname & " Where ID = " & IDVALUE & ";"
-        myCMD = New FbCommand(T, FB_Tabellen)
+        SQLAbfrage = "SELECT  LOCKDATETIME,LOCKINFO,ID  FROM " & Tabellenname & " Where ID = " & IDVALUE & ";"
+        myCMD = New FbCommand(SQLAbfrage, FB_Tabellen)
         Myreader = Nothing
 
         Myreader = myCMD.ExecuteReader
