@@ -241,7 +241,7 @@ Partial Public Class frmHauptform
         Updatecheck.CheckforFull = True
         Updatecheck.URL_PHP_BETA = ""
         Updatecheck.URL_PHP_FULL = My.Settings.UpdateURL & "PrilaVelVersion.php"
-        Updatecheck.CurrentFullVersion = 1002
+        Updatecheck.CurrentFullVersion = InterneProgrammVersionNummerKurz
         Updatecheck.ChangeURLPath = My.Settings.UpdateURL & "PrilaVelChange.txt"
         Updatecheck.Silent = False
         Dim dr As Windows.Forms.DialogResult

@@ -67,7 +67,7 @@ Partial Public Class frmHauptform
         Dim SQL As String = ""
 
         SQL = "Select ID,HSTNAME,Kuerzel from HErsteller order by hstname;"
-        FBFillDataset("Hersteller", 50, "", SQL, "", Nothing, Nothing)
+        FBFillDataset("Hersteller", FBDataAdapter_Hersteller, "", SQL, "", Nothing, Nothing)
         DGV_Hersteller.DataSource = FBDataset.Tables("Hersteller")
         DGV_Hersteller.AutoBinding = True
         DGV_Hersteller.SelectionMode = LightGridSelectionMode.FullRowSelect
