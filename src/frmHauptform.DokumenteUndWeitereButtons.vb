@@ -17,7 +17,6 @@ Partial Public Class frmHauptform
               ByVal e As ProgressChangedEventArgs
               ) Handles BGWDokumente.ProgressChanged
 
-        Dim aBackgroundWorker As BackgroundWorker = CType(sender, BackgroundWorker)
         ' UserState must be a BGWProgress; any other object makes CType throw, and Nothing fails
         ' on the Art access.
         Dim A_BGW_Argument As BGWProgress = CType(e.UserState, BGWProgress)
@@ -244,13 +243,12 @@ Partial Public Class frmHauptform
         Updatecheck.CurrentFullVersion = InterneProgrammVersionNummerKurz
         Updatecheck.ChangeURLPath = My.Settings.UpdateURL & "PrilaVelChange.txt"
         Updatecheck.Silent = False
-        Dim dr As Windows.Forms.DialogResult
         Dim AFrmCheckforUpdates As New FrmCheckforUpdates
 
 
         AFrmCheckforUpdates.WindowState = FormWindowState.Normal
 
-        dr = AFrmCheckforUpdates.ShowDialog()
+        AFrmCheckforUpdates.ShowDialog()
         AFrmCheckforUpdates.Dispose()
 
     End Sub

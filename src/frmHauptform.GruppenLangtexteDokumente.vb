@@ -21,7 +21,6 @@ Partial Public Class frmHauptform
         Dim Counter As Integer = 0
         Dim Rekordanzahl As Integer = 0
         Dim rowArtikel As DataRow
-        Dim datStart As DateTime = Now
         Dim WarengruppenID As String = ""
         Dim ProduktgruppenID As String = ""
         Dim RabattgruppenID As String = ""
@@ -44,23 +43,19 @@ Partial Public Class frmHauptform
         ' Columns are created up front because assigning to a missing column throws. The Contains
         ' check lets the worker run again on the same table.
         If SHKDataset.Tables("ARTIKEL").Columns.Contains("WARENGRUPPEN_BEZ") = False Then
-            Dim datC As DataColumn
-            datC = SHKDataset.Tables("ARTIKEL").Columns.Add("WARENGRUPPEN_BEZ", GetType(String))
+            SHKDataset.Tables("ARTIKEL").Columns.Add("WARENGRUPPEN_BEZ", GetType(String))
         End If
 
         If SHKDataset.Tables("ARTIKEL").Columns.Contains("PRODUKTGRUPPEN_BEZ") = False Then
-            Dim datC As DataColumn
-            datC = SHKDataset.Tables("ARTIKEL").Columns.Add("PRODUKTGRUPPEN_BEZ", GetType(String))
+            SHKDataset.Tables("ARTIKEL").Columns.Add("PRODUKTGRUPPEN_BEZ", GetType(String))
         End If
 
         If SHKDataset.Tables("ARTIKEL").Columns.Contains("RABATTGRUPPEN_BEZ") = False Then
-            Dim datC As DataColumn
-            datC = SHKDataset.Tables("ARTIKEL").Columns.Add("RABATTGRUPPEN_BEZ", GetType(String))
+            SHKDataset.Tables("ARTIKEL").Columns.Add("RABATTGRUPPEN_BEZ", GetType(String))
         End If
 
         If SHKDataset.Tables("ARTIKEL").Columns.Contains("BONUSGRUPPEN_BEZ") = False Then
-            Dim datC As DataColumn
-            datC = SHKDataset.Tables("ARTIKEL").Columns.Add("BONUSGRUPPEN_BEZ", GetType(String))
+            SHKDataset.Tables("ARTIKEL").Columns.Add("BONUSGRUPPEN_BEZ", GetType(String))
         End If
 
 
@@ -176,7 +171,6 @@ Partial Public Class frmHauptform
     ''' Runs on the UI thread and only updates the progress label and bar.
     ''' </summary>
     Private Sub BGWGruppen_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BGWGruppen.ProgressChanged
-        Dim BGWsender As BackgroundWorker = CType(sender, BackgroundWorker)
         Dim Progress As BGWProgress = CType(e.UserState, BGWProgress)
 
         If Progress.Art = BGWProgressArt.FORTSCHRITTSANZEIGE Then
@@ -271,11 +265,9 @@ Partial Public Class frmHauptform
         Dim Progress As BGWProgress = New BGWProgress
         Dim strLangtextzeile As String = ""
         Dim htLangtextzeile As New Hashtable
-        Dim datLangtextspalte As New DataColumn
         Dim Counter As Integer = 0
         Dim Rekordanzahl As Integer = 0
         Dim rowArtikel As DataRow
-        Dim datStart As DateTime = Now
         Dim Langtextnummer As String = ""
         Dim Langtextzeilen_Nummern As New List(Of Integer)
         Dim Langtextzeile_Nummer As Integer = 0
@@ -305,7 +297,7 @@ Partial Public Class frmHauptform
 
                 ' Single quotes are doubled so that a quote inside the number stays part of the
                 ' DataTable filter literal and does not end it.
-                rowsLangtextArtikel = SHKDataset.Tables("LANGTEXTE").Select("Langtextnummer='" & Langtextnummer.ToString.Replace("'", "''") & "'")
+                rowsLangtextArtikel = SHKDataset.Tables("LANGTEXTE").Select("Langtextnummer='" & Langtextnummer.Replace("'", "''") & "'")
                 If rowsLangtextArtikel.Length > 0 Then
                     For Each rowLangtexte In rowsLangtextArtikel
                         ' Val returns a Double that is stored as an Integer. A non-numeric line
@@ -316,7 +308,7 @@ Partial Public Class frmHauptform
                         ' the Contains check on the table is skipped for them.
                         If Not Langtextzeilen_Nummern.Contains(Langtextzeile_Nummer) Then
                             If SHKDataset.Tables("ARTIKEL").Columns.Contains("LANGTEXTZEILE_" & Langtextzeile_Nummer.ToString) = False Then
-                                datLangtextspalte = SHKDataset.Tables("ARTIKEL").Columns.Add("LANGTEXTZEILE_" & Langtextzeile_Nummer.ToString, GetType(String))
+                                SHKDataset.Tables("ARTIKEL").Columns.Add("LANGTEXTZEILE_" & Langtextzeile_Nummer.ToString, GetType(String))
                                 Langtextzeilen_Nummern.Add(Langtextzeile_Nummer)
                             End If
                         End If
@@ -359,7 +351,6 @@ Partial Public Class frmHauptform
     End Sub
 
     Private Sub BGWLangtexte_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BGWLangtexte.ProgressChanged
-        Dim BGWsender As BackgroundWorker = CType(sender, BackgroundWorker)
         Dim Progress As BGWProgress = CType(e.UserState, BGWProgress)
 
         If Progress.Art = BGWProgressArt.FORTSCHRITTSANZEIGE Then
@@ -462,9 +453,7 @@ Partial Public Class frmHauptform
         Dim strDateiname As String = ""
         Dim lngRekordanzahl As Integer = 0
         Dim lngCounter As Integer = 0
-        Dim datStart As DateTime = Now
         Dim strDokumenteneigenschaft As String = ""
-        Dim datC As DataColumn
         Dim rowArtikel As DataRow
 
         listSpaltennamen.Clear()
@@ -521,7 +510,7 @@ Partial Public Class frmHauptform
                     If listSpaltennamen.Contains(strDokumenteneigenschaft) = False Then
                         ' Neue Spalte anlegen mit Dokumentennamen und Stellvertreter
                         If SHKDataset.Tables("ARTIKEL").Columns.Contains(strDokumenteneigenschaft) = False Then
-                            datC = SHKDataset.Tables("ARTIKEL").Columns.Add(strDokumenteneigenschaft, GetType(String))
+                            SHKDataset.Tables("ARTIKEL").Columns.Add(strDokumenteneigenschaft, GetType(String))
                         End If
                         listSpaltennamen.Add(strDokumenteneigenschaft)
                     End If
@@ -534,7 +523,7 @@ Partial Public Class frmHauptform
                     If listSpaltennamen.Contains(strDokumenteneigenschaft) = False Then
                         ' Neue Spalte anlegen mit Dokumentennamen und Stellvertreter
                         If SHKDataset.Tables("ARTIKEL").Columns.Contains(strDokumenteneigenschaft) = False Then
-                            datC = SHKDataset.Tables("ARTIKEL").Columns.Add(strDokumenteneigenschaft, GetType(String))
+                            SHKDataset.Tables("ARTIKEL").Columns.Add(strDokumenteneigenschaft, GetType(String))
                         End If
                         listSpaltennamen.Add(strDokumenteneigenschaft)
                     End If
@@ -543,7 +532,7 @@ Partial Public Class frmHauptform
                     strDokumenteneigenschaft = "DOK_" & strDokumenttyp & strVerwendung & "_BEZ"
                     If listSpaltennamen.Contains(strDokumenteneigenschaft) = False Then
                         If SHKDataset.Tables("ARTIKEL").Columns.Contains(strDokumenteneigenschaft) = False Then
-                            datC = SHKDataset.Tables("ARTIKEL").Columns.Add(strDokumenteneigenschaft, GetType(String))
+                            SHKDataset.Tables("ARTIKEL").Columns.Add(strDokumenteneigenschaft, GetType(String))
                         End If
                         listSpaltennamen.Add(strDokumenteneigenschaft)
                     End If
@@ -552,7 +541,7 @@ Partial Public Class frmHauptform
                     strDokumenteneigenschaft = "DOK_" & strDokumenttyp & strVerwendung & "_SORTIERUNG"
                     If listSpaltennamen.Contains(strDokumenteneigenschaft) = False Then
                         If SHKDataset.Tables("ARTIKEL").Columns.Contains(strDokumenteneigenschaft) = False Then
-                            datC = SHKDataset.Tables("ARTIKEL").Columns.Add(strDokumenteneigenschaft, GetType(String))
+                            SHKDataset.Tables("ARTIKEL").Columns.Add(strDokumenteneigenschaft, GetType(String))
                         End If
                         listSpaltennamen.Add(strDokumenteneigenschaft)
                     End If

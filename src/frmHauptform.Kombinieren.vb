@@ -80,7 +80,7 @@ Partial Public Class frmHauptform
             Meldung = "Fehler beim Einlesen der CSV Datei..."
             GoTo Buttonende
         Else
-            txtStatus.Text = _Gesamtzeit.ElapsedMilliseconds.ToString().ToString & " ms zum Einlesen der Artikeltabelle" _
+            txtStatus.Text = _Gesamtzeit.ElapsedMilliseconds.ToString() & " ms zum Einlesen der Artikeltabelle" _
                              & vbNewLine & txtStatus.Text & vbNewLine
         End If
 
@@ -304,7 +304,7 @@ Partial Public Class frmHauptform
 
         ' Written next to the chosen CSV, not into the side-file folder. For folder C:\Daten and
         ' short name ABC, the file is C:\Daten\ABC_UL_ARTIKEL.CSV.
-        Call ExportDataSet2CSV(SHKDataset, "ARTIKEL", CStr(";"), HSTOrdner & "\" & txtHSTKuerzel.Text & "_UL_ARTIKEL.CSV", True)
+        Call ExportDataSet2CSV(SHKDataset, "ARTIKEL", ";", HSTOrdner & "\" & txtHSTKuerzel.Text & "_UL_ARTIKEL.CSV", True)
 
         txtStatus.Text = "Zeit zum Export der Daten in eine UL lesbare Datei: " & _Gesamtzeit.ElapsedMilliseconds.ToString() _
             & vbNewLine & "Dateiname: " & txtHSTKuerzel.Text & "_UL_ARTIKEL.CSV" & vbNewLine & txtStatus.Text
@@ -370,7 +370,6 @@ Buttonende:
         Dim Massangabe As String
         Dim Masswert As String
         Dim Masseinheit As String
-        Dim newSpalte As DataColumn
 
         BGWoutput = New BGWProgress()
         Werksartikelnummer = ""
@@ -379,7 +378,6 @@ Buttonende:
         Masseinheit = ""
         Index = 0
         Maximum = 0
-        Dim Start As Date = Now
 
         ' One more than the row count, so Index never equals Maximum inside the loop and the final
         ' 100 is sent after it. With 1000 rows, Maximum is 1001, and the reports at rows 1, 500
@@ -404,13 +402,13 @@ Buttonende:
             ' change no article. An empty Massangabe yields columns named MASSANGABE_, MASSWERT_
             ' and MASSEINHEIT_.
             If Not SHKDataset.Tables("ARTIKEL").Columns.Contains("MASSANGABE_" & Massangabe) Then
-                newSpalte = SHKDataset.Tables("ARTIKEL").Columns.Add("MASSANGABE_" & Massangabe, GetType(String))
+                SHKDataset.Tables("ARTIKEL").Columns.Add("MASSANGABE_" & Massangabe, GetType(String))
             End If
             If Not SHKDataset.Tables("ARTIKEL").Columns.Contains("MASSWERT_" & Massangabe) Then
-                newSpalte = SHKDataset.Tables("ARTIKEL").Columns.Add("MASSWERT_" & Massangabe, GetType(String))
+                SHKDataset.Tables("ARTIKEL").Columns.Add("MASSWERT_" & Massangabe, GetType(String))
             End If
             If Not SHKDataset.Tables("ARTIKEL").Columns.Contains("MASSEINHEIT_" & Massangabe) Then
-                newSpalte = SHKDataset.Tables("ARTIKEL").Columns.Add("MASSEINHEIT_" & Massangabe, GetType(String))
+                SHKDataset.Tables("ARTIKEL").Columns.Add("MASSEINHEIT_" & Massangabe, GetType(String))
             End If
 
 
@@ -431,8 +429,8 @@ Buttonende:
             ' with progress events.
             If Index = 1 Or Index Mod 500 = 0 Or Index = Maximum Then
                 BGWoutput.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
-                BGWoutput.Counter = CInt(Index)
-                BGWoutput.Rekordanzahl = CInt(Maximum)
+                BGWoutput.Counter = Index
+                BGWoutput.Rekordanzahl = Maximum
                 worker.ReportProgress(CInt(((Index * 100) / Maximum)), BGWoutput)
             End If
 
@@ -448,8 +446,8 @@ Buttonende:
 
         'Reportprogress auf 100 setzen
         BGWoutput.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
-        BGWoutput.Counter = CInt(Maximum)
-        BGWoutput.Rekordanzahl = CInt(Maximum)
+        BGWoutput.Counter = Maximum
+        BGWoutput.Rekordanzahl = Maximum
         ' A cancellation leaves through Exit Sub before this point, so only a full pass reports
         ' 100 and sets the result.
         worker.ReportProgress(100, BGWoutput)
@@ -471,8 +469,6 @@ Buttonende:
         'Erstellt am : 09.01.2013
         'Letzte Änderung am: 06.01.2015
 
-        Dim worker As System.ComponentModel.BackgroundWorker = _
-                CType(sender, System.ComponentModel.BackgroundWorker)
         Dim output As BGWProgress = CType(e.UserState, BGWProgress)
 
         '---------- Fortschrittsanzeige:

@@ -161,8 +161,6 @@ Partial Public Class frmHauptform
 #Region "DIAG / TEST"
     Private Sub cmdDiag_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDiag.Click
 
-
-        Dim strDiag As String = ""
     End Sub
 #End Region
 
