@@ -60,12 +60,12 @@ Partial Public Class frmHauptform
 
 
         '''' Hashtable für Gruppenbezeichnungen anlegen
-        For Each rowArtikel In SHKDataset.Tables("GRUPPEN").Rows
+        For Each rowGruppe As DataRow In SHKDataset.Tables("GRUPPEN").Rows
             ' Key is trimmed group type, "_" and trimmed group number. For a repeated key the
             ' first row's name is kept.
-            strGruppenKey = rowArtikel("GRUPPENART").ToString.Trim & "_" & rowArtikel("GRUPPENNUMMER").ToString.Trim
+            strGruppenKey = rowGruppe("GRUPPENART").ToString.Trim & "_" & rowGruppe("GRUPPENNUMMER").ToString.Trim
             If htGruppen.ContainsKey(strGruppenKey) = False Then
-                htGruppen.Add(strGruppenKey, rowArtikel("GRUPPENBEZEICHNUNG").ToString)
+                htGruppen.Add(strGruppenKey, rowGruppe("GRUPPENBEZEICHNUNG").ToString)
             End If
         Next
 
@@ -447,8 +447,8 @@ Partial Public Class frmHauptform
         Dim strStellvertreter As String = ""
         Dim strBezeichnung As String = ""
         Dim strSortierfolge As String = ""
-        Dim folder As String
-        Dim folders As ReadOnlyCollection(Of String)
+        Dim Dateipfad As String
+        Dim Dateipfade As ReadOnlyCollection(Of String)
         Dim htDatei_Datei As New Hashtable
         Dim strDateiname As String = ""
         Dim lngRekordanzahl As Integer = 0
@@ -465,14 +465,14 @@ Partial Public Class frmHauptform
         ' Zunächst das gesamte Verzeichnisbaum einlesen (Hersteller_Hauptordner) 
         ' in eine Hashtable Dateiname - Pfad\Dateiname
 
-        folders = My.Computer.FileSystem.GetFiles(Hersteller_Hauptordner, FileIO.SearchOption.SearchAllSubDirectories, "*.*")
+        Dateipfade = My.Computer.FileSystem.GetFiles(Hersteller_Hauptordner, FileIO.SearchOption.SearchAllSubDirectories, "*.*")
 
-        For Each folder In folders
-            strDateiname = System.IO.Path.GetFileName(folder)
+        For Each Dateipfad In Dateipfade
+            strDateiname = System.IO.Path.GetFileName(Dateipfad)
             ' When the same file name occurs in several subfolders, the first path returned by
             ' GetFiles wins. Keys are lower-cased so that the lookup below ignores case.
             If htDatei_Datei.ContainsKey(strDateiname.ToLower) = False Then
-                htDatei_Datei.Add(strDateiname.ToLower, folder)
+                htDatei_Datei.Add(strDateiname.ToLower, Dateipfad)
             End If
         Next
 

@@ -28,7 +28,7 @@ Partial Public Class frmHauptform
 
         End Try
     End Sub
-    Private Sub ToolStripMenuItem_ProtokollordnerÖffnen_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_ProtokollordnerÖffnen.Click
+    Private Sub ToolStripMenuItem_ProtokollordnerÖffnen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_ProtokollordnerÖffnen.Click
         Protokollordneröffnen()
     End Sub
     Private Sub ToolStripMenuItem_Info_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_Info.Click
