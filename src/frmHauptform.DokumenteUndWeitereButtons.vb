@@ -206,7 +206,6 @@ Partial Public Class frmHauptform
     Private Sub cmdLoeschen_Click(sender As Object, e As EventArgs) Handles cmdLoeschen.Click
 
         Dim dr As DialogResult
-        Dim sKomplett_Delet_Hersteller_SQL As String = ""
         Dim nHerstellerID As Long
 
         ' The default button is No, so pressing Enter does not delete.
@@ -221,9 +220,7 @@ Partial Public Class frmHauptform
         ' text.
         If Not Long.TryParse(lblID.Text, nHerstellerID) Then Exit Sub
 
-        sKomplett_Delet_Hersteller_SQL = "delete from Hersteller where ID=" & nHerstellerID.ToString & ";"
-
-        FBExecuteSQLNonQuery(sKomplett_Delet_Hersteller_SQL, Nothing)
+        FBExecuteSQLNonQuery("delete from Hersteller where ID=" & nHerstellerID.ToString & ";", Nothing)
 
         ' The grid is refilled so the deleted manufacturer disappears from it.
         DGVHerstellerFuellen()

@@ -109,8 +109,6 @@ Partial Public Class frmHauptform
     ''' </summary>
     Private Sub frmHauptform_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        Dim strLayout As String = ""
-
         ' Programmeinstellungen in die Datenbank:
 
         ' Hauptfensterformat in die Datenbank schreiben:
@@ -120,8 +118,7 @@ Partial Public Class frmHauptform
         FBSetProgrammParameter("frmHauptform_width", FBProgramParameterType.INTEGER, Me.Width, "APPPARAMETER", Nothing)
 
         ' Layout der Hersteller in die Datenbank
-        strLayout = LightGrid_SaveColumnLayoutOrder(DGV_Hersteller)
-        FBSetProgrammParameter("LAYOUT_HERSTELLER", FBProgramParameterType.STRING, strLayout, "APPPARAMETER", Nothing)
+        FBSetProgrammParameter("LAYOUT_HERSTELLER", FBProgramParameterType.STRING, LightGrid_SaveColumnLayoutOrder(DGV_Hersteller), "APPPARAMETER", Nothing)
 
         ' Benutzernamen/Passwort
         FBSetProgrammParameter("SHKBENUTZERNAME", FBProgramParameterType.STRING, txtSHKBenutzername.Text, "APPPARAMETER", Nothing)

@@ -77,8 +77,6 @@ Partial Public Class frmHauptform
         Dim myCommand As FbCommand
         Dim SQL As String = ""
 
-        myCommand = Nothing
-
         ' Pending edits of the current manufacturer are saved before the fields are cleared.
         ' Otherwise the cleared form would be lost, or written over the old row.
         Hersteller_speichern()
@@ -356,33 +354,22 @@ Partial Public Class frmHauptform
         End If
     End Sub
     Private Sub cmdMagicWeb_Bild_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdMagicWeb_Bild.Click
-        Dim Web_Bild As String = ""
-
         ' Example: HstId "123", short code "ABC" gives .../images/123/DE/ABC_BILDER_WEB_B.zip.
         ' Pictures have no _STANDARD subfolder and no price suffix.
-        Web_Bild = "http://www.shk-branchenportal.de/download/images/" & _
+        txtWeb_Bild.Text = "http://www.shk-branchenportal.de/download/images/" & _
             txtHstId.Text.Trim & "/DE/" & _
             txtHSTKuerzel.Text & "_BILDER_WEB_B.zip"
-
-        txtWeb_Bild.Text = Web_Bild
     End Sub
     Private Sub cmdMagicWeb_Bild_ZO_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdMagicWeb_Bild_ZO.Click
-        Dim Web_Bild_ZO As String = ""
-
-        Web_Bild_ZO = "http://www.shk-branchenportal.de/download/images/" & _
+        txtWeb_Bild_ZO.Text = "http://www.shk-branchenportal.de/download/images/" & _
             txtHstId.Text.Trim & "/DE/" & _
             txtHSTKuerzel.Text & "_BILDZ_WEB_GESAMT.zip"
-
-        txtWeb_Bild_ZO.Text = Web_Bild_ZO
     End Sub
     Private Sub cmdLOKAL_BILD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLOKAL_BILD.Click
         Dim oDialog As OpenFileDialog = New OpenFileDialog()
-        Dim Datei As String = ""
 
         oDialog.DefaultExt = "zip"
-        Datei = txtHSTKuerzel.Text & "_BILDER_WEB_B.zip"
-
-        oDialog.FileName = Datei
+        oDialog.FileName = txtHSTKuerzel.Text & "_BILDER_WEB_B.zip"
 
         If System.IO.File.Exists(txtLOKAL_BILD.Text) = True Then
             oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLOKAL_BILD.Text)
@@ -410,12 +397,9 @@ Partial Public Class frmHauptform
     End Sub
     Private Sub cmdLokal_Bild_ZO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLokal_Bild_ZO.Click
         Dim oDialog As OpenFileDialog = New OpenFileDialog()
-        Dim Datei As String = ""
 
         oDialog.DefaultExt = "zip"
-        Datei = txtHSTKuerzel.Text & "_BILDZ_WEB_GESAMT.zip"
-
-        oDialog.FileName = Datei
+        oDialog.FileName = txtHSTKuerzel.Text & "_BILDZ_WEB_GESAMT.zip"
 
         If System.IO.File.Exists(txtLokal_Bild_ZO.Text) = True Then
             oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLokal_Bild_ZO.Text)
@@ -466,35 +450,24 @@ Partial Public Class frmHauptform
         myDownload.Dispose()
     End Sub
     Private Sub cmdMagicWeb_Dok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMagicWeb_Dok.Click
-        Dim Web_Dok As String = ""
-
         ' Documents use the images path plus the _STANDARD subfolder:
         ' .../images/123/DE/ABC_STANDARD/ABC_DOKUMENTE.zip.
-        Web_Dok = "http://www.shk-branchenportal.de/download/images/" & _
+        txtWeb_Dok.Text = "http://www.shk-branchenportal.de/download/images/" & _
             txtHstId.Text.Trim & "/DE/" & _
             txtHSTKuerzel.Text & "_STANDARD/" & _
             txtHSTKuerzel.Text & "_DOKUMENTE.zip"
-
-        txtWeb_Dok.Text = Web_Dok
     End Sub
     Private Sub cmdMagicWeb_Dok_ZO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMagicWeb_Dok_ZO.Click
-        Dim Web_Dok_ZO As String = ""
-
-        Web_Dok_ZO = "http://www.shk-branchenportal.de/download/images/" & _
+        txtWeb_Dok_ZO.Text = "http://www.shk-branchenportal.de/download/images/" & _
             txtHstId.Text.Trim & "/DE/" & _
             txtHSTKuerzel.Text & "_STANDARD/" & _
             txtHSTKuerzel.Text & "_DOKZ_GESAMT.zip"
-
-        txtWeb_Dok_ZO.Text = Web_Dok_ZO
     End Sub
     Private Sub cmdLokal_Dok_ZO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLokal_Dok_ZO.Click
         Dim oDialog As OpenFileDialog = New OpenFileDialog()
-        Dim Datei As String = ""
 
         oDialog.DefaultExt = "zip"
-        Datei = txtHSTKuerzel.Text & "_DOKZ_GESAMT.zip"
-
-        oDialog.FileName = Datei
+        oDialog.FileName = txtHSTKuerzel.Text & "_DOKZ_GESAMT.zip"
 
         If System.IO.File.Exists(txtLokal_Dok_ZO.Text) = True Then
             oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLokal_Dok_ZO.Text)
@@ -521,12 +494,9 @@ Partial Public Class frmHauptform
     End Sub
     Private Sub cmdLOKAL_Dok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLOKAL_Dok.Click
         Dim oDialog As OpenFileDialog = New OpenFileDialog()
-        Dim Datei As String = ""
 
         oDialog.DefaultExt = "zip"
-        Datei = txtHSTKuerzel.Text & "_DOKUMENTE.zip"
-
-        oDialog.FileName = Datei
+        oDialog.FileName = txtHSTKuerzel.Text & "_DOKUMENTE.zip"
 
         If System.IO.File.Exists(txtLOKAL_Dok.Text) = True Then
             oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLOKAL_Dok.Text)
