@@ -17,8 +17,6 @@ Partial Public Class frmHauptform
               ByVal e As ProgressChangedEventArgs
               ) Handles BGWDokumente.ProgressChanged
 
-        ' UserState must be a BGWProgress; any other object makes CType throw, and Nothing fails
-        ' on the Art access.
         Dim A_BGW_Argument As BGWProgress = CType(e.UserState, BGWProgress)
 
         If A_BGW_Argument.Art = BGWProgressArt.FORTSCHRITTSANZEIGE Then 'Info für FortschrittsAnzeige erhalten

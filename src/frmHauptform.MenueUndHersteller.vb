@@ -133,7 +133,6 @@ Partial Public Class frmHauptform
             'Parameter übergeben
             myCommand.Parameters.AddWithValue("@HSTNAME", txtHstName.Text)
             myCommand.Parameters.AddWithValue("@KUERZEL", txtHSTKuerzel.Text)
-            ' The checkbox is stored as 1 or 0.
             myCommand.Parameters.AddWithValue("@MITPREISE", IIf(chkMitPreise.Checked = True, 1, 0))
             ' Val reads leading digits only: "12abc" gives 12, and empty or non-numeric text gives
             ' 0.

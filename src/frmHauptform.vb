@@ -33,19 +33,10 @@ Partial Public Class frmHauptform
     Friend WithEvents cmdLokal_CSV_Unzip As PureComponents.EntrySet.Controls.Button
     Friend WithEvents cmdKombinieren As PureComponents.EntrySet.Controls.Button
     Friend WithEvents PBarFortschritt As System.Windows.Forms.ProgressBar
-    ''' <summary>
-    ''' BackgroundWorker runs DoWork on a pool thread. Controls such as the progress bar and status
-    ''' box may be updated only from ProgressChanged or RunWorkerCompleted, which are raised on the
-    ''' thread that started the worker when that is the UI thread.
-    ''' </summary>
     Friend WithEvents BGWArtikelmasse As System.ComponentModel.BackgroundWorker
     Friend WithEvents lblPBarFortschritt As PureComponents.EntrySet.Controls.Label
     Friend WithEvents cmdAbbruch As PureComponents.EntrySet.Controls.Button
     Friend WithEvents txtStatus As PureComponents.EntrySet.Controls.EditBox
-    ''' <summary>
-    ''' The workers are independent components. Starting one while it is already busy throws, so
-    ''' each needs its own IsBusy check before RunWorkerAsync.
-    ''' </summary>
     Friend WithEvents BGWGruppen As System.ComponentModel.BackgroundWorker
     Friend WithEvents BGWLangtexte As System.ComponentModel.BackgroundWorker
     Friend WithEvents BGWDokumente As System.ComponentModel.BackgroundWorker
@@ -56,22 +47,10 @@ Partial Public Class frmHauptform
     'Wird vom Windows Form-Designer benötigt.
     Private components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' This starts as an empty string rather than Nothing, so comparisons and concatenation with it
-    ''' need no null check before a row is chosen.
-    ''' </summary>
     Dim HID_aktuell As String = ""
-    ''' <summary>
-    ''' A plain Boolean starts False, so nothing is cancelled until the flag is set. It must be
-    ''' reset before a later run, or that run sees the old request.
-    ''' </summary>
     Dim Abbruch_angefordert As Boolean = False
     Dim Hersteller_Hauptordner As String = ""
 
-    ''' <summary>
-    ''' InitializeComponent must run before any control field is read, because every WithEvents
-    ''' field is Nothing until then.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -79,12 +58,7 @@ Partial Public Class frmHauptform
     'Formüberschreibungen bereinigen die Komponentenliste.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' Try/Finally makes the base Dispose run even when disposing the contained components
-        ' throws, so the form's own handle is still released.
         Try
-            ' The component container is touched only when disposing is True. On the finalizer
-            ' path the managed objects may already be finalized. It can also be Nothing when no
-            ' container-based component was created.
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
