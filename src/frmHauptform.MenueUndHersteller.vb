@@ -109,7 +109,7 @@ Partial Public Class frmHauptform
         DGVHerstellerFuellen()
     End Sub
     Public Sub Hersteller_speichern()
-        Dim myCommand As New FbCommand
+        Dim myCommand As FbCommand
         Dim SQL As String = ""
 
         ' The update runs only when a row has been loaded (HID_aktuell) and the form still shows
@@ -205,7 +205,7 @@ Partial Public Class frmHauptform
         Dim ID As String = ""
         Dim SQL As String = ""
         Dim myReader As FbDataReader = Nothing
-        Dim myCommand As New FbCommand
+        Dim myCommand As FbCommand
         ' The previous manufacturer is saved first, while HID_aktuell still holds its ID, so edits
         ' are written to the old row before the clicked row is loaded.
         Hersteller_speichern()
