@@ -28,7 +28,7 @@ Partial Public Class frmHauptform
 
         End Try
     End Sub
-    Private Sub ToolStripMenuItem_ProtokollordnerÖffnen_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_ProtokollordnerÖffnen.Click
+    Private Sub ToolStripMenuItem_ProtokollordnerÖffnen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_ProtokollordnerÖffnen.Click
         Protokollordneröffnen()
     End Sub
     Private Sub ToolStripMenuItem_Info_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem_Info.Click
@@ -67,7 +67,7 @@ Partial Public Class frmHauptform
         Dim SQL As String = ""
 
         SQL = "Select ID,HSTNAME,Kuerzel from HErsteller order by hstname;"
-        FBFillDataset("Hersteller", 50, "", SQL, "", Nothing, Nothing)
+        FBFillDataset("Hersteller", FBDataAdapter_Hersteller, "", SQL, "", Nothing, Nothing)
         DGV_Hersteller.DataSource = FBDataset.Tables("Hersteller")
         DGV_Hersteller.AutoBinding = True
         DGV_Hersteller.SelectionMode = LightGridSelectionMode.FullRowSelect
@@ -76,8 +76,6 @@ Partial Public Class frmHauptform
     Private Sub cmdNeu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNeu.Click
         Dim myCommand As FbCommand
         Dim SQL As String = ""
-
-        myCommand = Nothing
 
         ' Pending edits of the current manufacturer are saved before the fields are cleared.
         ' Otherwise the cleared form would be lost, or written over the old row.
@@ -111,7 +109,7 @@ Partial Public Class frmHauptform
         DGVHerstellerFuellen()
     End Sub
     Public Sub Hersteller_speichern()
-        Dim myCommand As New FbCommand
+        Dim myCommand As FbCommand
         Dim SQL As String = ""
 
         ' The update runs only when a row has been loaded (HID_aktuell) and the form still shows
@@ -135,7 +133,6 @@ Partial Public Class frmHauptform
             'Parameter übergeben
             myCommand.Parameters.AddWithValue("@HSTNAME", txtHstName.Text)
             myCommand.Parameters.AddWithValue("@KUERZEL", txtHSTKuerzel.Text)
-            ' The checkbox is stored as 1 or 0.
             myCommand.Parameters.AddWithValue("@MITPREISE", IIf(chkMitPreise.Checked = True, 1, 0))
             ' Val reads leading digits only: "12abc" gives 12, and empty or non-numeric text gives
             ' 0.
@@ -208,7 +205,7 @@ Partial Public Class frmHauptform
         Dim ID As String = ""
         Dim SQL As String = ""
         Dim myReader As FbDataReader = Nothing
-        Dim myCommand As New FbCommand
+        Dim myCommand As FbCommand
         ' The previous manufacturer is saved first, while HID_aktuell still holds its ID, so edits
         ' are written to the old row before the clicked row is loaded.
         Hersteller_speichern()
@@ -356,33 +353,22 @@ Partial Public Class frmHauptform
         End If
     End Sub
     Private Sub cmdMagicWeb_Bild_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdMagicWeb_Bild.Click
-        Dim Web_Bild As String = ""
-
         ' Example: HstId "123", short code "ABC" gives .../images/123/DE/ABC_BILDER_WEB_B.zip.
         ' Pictures have no _STANDARD subfolder and no price suffix.
-        Web_Bild = "http://www.shk-branchenportal.de/download/images/" & _
+        txtWeb_Bild.Text = "http://www.shk-branchenportal.de/download/images/" & _
             txtHstId.Text.Trim & "/DE/" & _
             txtHSTKuerzel.Text & "_BILDER_WEB_B.zip"
-
-        txtWeb_Bild.Text = Web_Bild
     End Sub
     Private Sub cmdMagicWeb_Bild_ZO_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdMagicWeb_Bild_ZO.Click
-        Dim Web_Bild_ZO As String = ""
-
-        Web_Bild_ZO = "http://www.shk-branchenportal.de/download/images/" & _
+        txtWeb_Bild_ZO.Text = "http://www.shk-branchenportal.de/download/images/" & _
             txtHstId.Text.Trim & "/DE/" & _
             txtHSTKuerzel.Text & "_BILDZ_WEB_GESAMT.zip"
-
-        txtWeb_Bild_ZO.Text = Web_Bild_ZO
     End Sub
     Private Sub cmdLOKAL_BILD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLOKAL_BILD.Click
         Dim oDialog As OpenFileDialog = New OpenFileDialog()
-        Dim Datei As String = ""
 
         oDialog.DefaultExt = "zip"
-        Datei = txtHSTKuerzel.Text & "_BILDER_WEB_B.zip"
-
-        oDialog.FileName = Datei
+        oDialog.FileName = txtHSTKuerzel.Text & "_BILDER_WEB_B.zip"
 
         If System.IO.File.Exists(txtLOKAL_BILD.Text) = True Then
             oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLOKAL_BILD.Text)
@@ -410,12 +396,9 @@ Partial Public Class frmHauptform
     End Sub
     Private Sub cmdLokal_Bild_ZO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLokal_Bild_ZO.Click
         Dim oDialog As OpenFileDialog = New OpenFileDialog()
-        Dim Datei As String = ""
 
         oDialog.DefaultExt = "zip"
-        Datei = txtHSTKuerzel.Text & "_BILDZ_WEB_GESAMT.zip"
-
-        oDialog.FileName = Datei
+        oDialog.FileName = txtHSTKuerzel.Text & "_BILDZ_WEB_GESAMT.zip"
 
         If System.IO.File.Exists(txtLokal_Bild_ZO.Text) = True Then
             oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLokal_Bild_ZO.Text)
@@ -466,35 +449,24 @@ Partial Public Class frmHauptform
         myDownload.Dispose()
     End Sub
     Private Sub cmdMagicWeb_Dok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMagicWeb_Dok.Click
-        Dim Web_Dok As String = ""
-
         ' Documents use the images path plus the _STANDARD subfolder:
         ' .../images/123/DE/ABC_STANDARD/ABC_DOKUMENTE.zip.
-        Web_Dok = "http://www.shk-branchenportal.de/download/images/" & _
+        txtWeb_Dok.Text = "http://www.shk-branchenportal.de/download/images/" & _
             txtHstId.Text.Trim & "/DE/" & _
             txtHSTKuerzel.Text & "_STANDARD/" & _
             txtHSTKuerzel.Text & "_DOKUMENTE.zip"
-
-        txtWeb_Dok.Text = Web_Dok
     End Sub
     Private Sub cmdMagicWeb_Dok_ZO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMagicWeb_Dok_ZO.Click
-        Dim Web_Dok_ZO As String = ""
-
-        Web_Dok_ZO = "http://www.shk-branchenportal.de/download/images/" & _
+        txtWeb_Dok_ZO.Text = "http://www.shk-branchenportal.de/download/images/" & _
             txtHstId.Text.Trim & "/DE/" & _
             txtHSTKuerzel.Text & "_STANDARD/" & _
             txtHSTKuerzel.Text & "_DOKZ_GESAMT.zip"
-
-        txtWeb_Dok_ZO.Text = Web_Dok_ZO
     End Sub
     Private Sub cmdLokal_Dok_ZO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLokal_Dok_ZO.Click
         Dim oDialog As OpenFileDialog = New OpenFileDialog()
-        Dim Datei As String = ""
 
         oDialog.DefaultExt = "zip"
-        Datei = txtHSTKuerzel.Text & "_DOKZ_GESAMT.zip"
-
-        oDialog.FileName = Datei
+        oDialog.FileName = txtHSTKuerzel.Text & "_DOKZ_GESAMT.zip"
 
         If System.IO.File.Exists(txtLokal_Dok_ZO.Text) = True Then
             oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLokal_Dok_ZO.Text)
@@ -521,12 +493,9 @@ Partial Public Class frmHauptform
     End Sub
     Private Sub cmdLOKAL_Dok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLOKAL_Dok.Click
         Dim oDialog As OpenFileDialog = New OpenFileDialog()
-        Dim Datei As String = ""
 
         oDialog.DefaultExt = "zip"
-        Datei = txtHSTKuerzel.Text & "_DOKUMENTE.zip"
-
-        oDialog.FileName = Datei
+        oDialog.FileName = txtHSTKuerzel.Text & "_DOKUMENTE.zip"
 
         If System.IO.File.Exists(txtLOKAL_Dok.Text) = True Then
             oDialog.InitialDirectory = System.IO.Path.GetDirectoryName(txtLOKAL_Dok.Text)

@@ -17,9 +17,6 @@ Partial Public Class frmHauptform
               ByVal e As ProgressChangedEventArgs
               ) Handles BGWDokumente.ProgressChanged
 
-        Dim aBackgroundWorker As BackgroundWorker = CType(sender, BackgroundWorker)
-        ' UserState must be a BGWProgress; any other object makes CType throw, and Nothing fails
-        ' on the Art access.
         Dim A_BGW_Argument As BGWProgress = CType(e.UserState, BGWProgress)
 
         If A_BGW_Argument.Art = BGWProgressArt.FORTSCHRITTSANZEIGE Then 'Info für FortschrittsAnzeige erhalten
@@ -207,7 +204,6 @@ Partial Public Class frmHauptform
     Private Sub cmdLoeschen_Click(sender As Object, e As EventArgs) Handles cmdLoeschen.Click
 
         Dim dr As DialogResult
-        Dim sKomplett_Delet_Hersteller_SQL As String = ""
         Dim nHerstellerID As Long
 
         ' The default button is No, so pressing Enter does not delete.
@@ -222,9 +218,7 @@ Partial Public Class frmHauptform
         ' text.
         If Not Long.TryParse(lblID.Text, nHerstellerID) Then Exit Sub
 
-        sKomplett_Delet_Hersteller_SQL = "delete from Hersteller where ID=" & nHerstellerID.ToString & ";"
-
-        FBExecuteSQLNonQuery(sKomplett_Delet_Hersteller_SQL, Nothing)
+        FBExecuteSQLNonQuery("delete from Hersteller where ID=" & nHerstellerID.ToString & ";", Nothing)
 
         ' The grid is refilled so the deleted manufacturer disappears from it.
         DGVHerstellerFuellen()
@@ -241,16 +235,15 @@ Partial Public Class frmHauptform
         Updatecheck.CheckforFull = True
         Updatecheck.URL_PHP_BETA = ""
         Updatecheck.URL_PHP_FULL = My.Settings.UpdateURL & "PrilaVelVersion.php"
-        Updatecheck.CurrentFullVersion = 1002
+        Updatecheck.CurrentFullVersion = InterneProgrammVersionNummerKurz
         Updatecheck.ChangeURLPath = My.Settings.UpdateURL & "PrilaVelChange.txt"
         Updatecheck.Silent = False
-        Dim dr As Windows.Forms.DialogResult
         Dim AFrmCheckforUpdates As New FrmCheckforUpdates
 
 
         AFrmCheckforUpdates.WindowState = FormWindowState.Normal
 
-        dr = AFrmCheckforUpdates.ShowDialog()
+        AFrmCheckforUpdates.ShowDialog()
         AFrmCheckforUpdates.Dispose()
 
     End Sub
